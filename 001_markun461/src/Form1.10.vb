@@ -1,8 +1,6 @@
 Partial Class Form1
     Inherits System.Windows.Forms.Form
 
-    Public cmbo_path As Boolean
-    Dim paper_size_index As Integer
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         Dim res As Integer
         Dim width() As Integer = {74, 59, 50, 36}

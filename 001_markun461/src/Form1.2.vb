@@ -66,7 +66,6 @@ Partial Friend Class Form1
     Private auto_black_ok As Boolean                            '未使用
     Private draw_lbl_flg As Boolean                             '未使用
     Private read_end As Boolean
-    Private passformdispflg As Boolean
     Private t_f_flg As Boolean                                  '採点レーンヘッダーステータスバー関係
     Public kekka_su As Integer
     Public groupe_cng As Boolean
@@ -214,14 +213,14 @@ Partial Friend Class Form1
         Dim dp As String
         Dim k As Integer
         Dim ct As Integer
-        ' For example, "C:\Users\name\Documents" becomes "C:\Users\name\Documents\markunresult".
-        ' That folder must exist, because GetDirectories throws DirectoryNotFoundException
-        ' otherwise.
+        ' For example, "C:\Users\name\Documents" becomes "C:\Users\name\Documents\markunresults",
+        ' the results' root that Form1_Load sets. That folder must exist, because GetDirectories
+        ' throws DirectoryNotFoundException otherwise.
         Dim fn As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         If fn.Substring((Len(fn) - 1), 1) <> "\" Then
             fn = fn & "\"
         End If
-        fn = fn & "markunresult"
+        fn = fn & "markunresults"
         Dim dirList As String() = System.IO.Directory.GetDirectories(fn, _
         "*.*", SearchOption.AllDirectories)                                     '20201228変更　フォルダー内すべて取得できるようにする
         ' The list holds every folder at any depth, in the order GetDirectories returns them. Each

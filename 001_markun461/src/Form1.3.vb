@@ -588,7 +588,7 @@ Further_step:
     ''' Weighted digit sum with weights 8,5,3,7,2,9; a non-digit counts as 0. For example, "123456"
     ''' gives 8+10+9+28+10+54 = 119, which is rejected.
     ''' </summary>
-    Private Function chk_pass(path As String) As Boolean
+    Friend Function chk_pass(path As String) As Boolean
         Dim pass_buf As String
         Dim w1(6) As Integer
         Dim resultInfo As DialogResult

@@ -1,71 +1,7 @@
 Partial Class Form1
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
-    Friend WithEvents ファイルFToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents 終了EToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ファイルFToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents 終了EToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ヘルプHToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents オンラインマニュアルMToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents マーくんVer44についてAToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ライセンスキーについてLToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents LineShape6 As Microsoft.VisualBasic.PowerPacks.LineShape
-    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
-    Friend WithEvents RadioButton16 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton17 As System.Windows.Forms.RadioButton
-    Friend WithEvents LineShape7 As Microsoft.VisualBasic.PowerPacks.LineShape
-    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
-    Friend WithEvents RadioButton15 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton18 As System.Windows.Forms.RadioButton
-    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
-    Friend WithEvents LinkLabel17 As System.Windows.Forms.LinkLabel
-    Friend WithEvents LinkLabel18 As System.Windows.Forms.LinkLabel
-    Friend WithEvents LinkLabel15 As System.Windows.Forms.LinkLabel
-    Friend WithEvents LinkLabel12 As System.Windows.Forms.LinkLabel
     Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
-    Friend WithEvents LinkLabel8 As System.Windows.Forms.LinkLabel
-    Friend WithEvents GroupBox15 As System.Windows.Forms.GroupBox
-    Friend WithEvents Button13 As System.Windows.Forms.Button
-    Friend WithEvents ListBox3 As System.Windows.Forms.ListBox
-    Friend WithEvents LinkLabel16 As System.Windows.Forms.LinkLabel
-    Friend WithEvents Panel7 As System.Windows.Forms.Panel
-    Friend WithEvents GroupBox16 As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox17 As System.Windows.Forms.GroupBox
-    Friend WithEvents LinkLabel20 As System.Windows.Forms.LinkLabel
-    Friend WithEvents LinkLabel19 As System.Windows.Forms.LinkLabel
-    Friend WithEvents LinkLabel21 As System.Windows.Forms.LinkLabel
-    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
-    Friend WithEvents PictureBox5 As System.Windows.Forms.PictureBox
-    Friend WithEvents Label28 As System.Windows.Forms.Label
-    Friend WithEvents GroupBox18 As System.Windows.Forms.GroupBox
-    Friend WithEvents RadioButton7 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton8 As System.Windows.Forms.RadioButton
-    Friend WithEvents LinkLabel22 As System.Windows.Forms.LinkLabel
-    Friend WithEvents LinkLabel23 As System.Windows.Forms.LinkLabel
-    Public WithEvents File1 As Microsoft.VisualBasic.Compatibility.VB6.FileListBox
-    Friend WithEvents GroupBox19 As System.Windows.Forms.GroupBox
-    Friend WithEvents RadioButton9 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton19 As System.Windows.Forms.RadioButton
-    Friend WithEvents GroupBox20 As System.Windows.Forms.GroupBox
-    Friend WithEvents LinkLabel24 As System.Windows.Forms.LinkLabel
-    Friend WithEvents ShapeContainer3 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
-    Friend WithEvents LineShape8 As Microsoft.VisualBasic.PowerPacks.LineShape
-    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
-    Friend WithEvents GroupBox22 As System.Windows.Forms.GroupBox
-    Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
-    Friend WithEvents Label34 As System.Windows.Forms.Label
-    Friend WithEvents Label35 As System.Windows.Forms.Label
-    Friend WithEvents Label36 As System.Windows.Forms.Label
-    Friend WithEvents TextBox12 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox13 As System.Windows.Forms.TextBox
     Friend WithEvents ShapeContainer4 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
     Friend WithEvents LineShape9 As Microsoft.VisualBasic.PowerPacks.LineShape
-    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
-    Friend WithEvents ComboBox3 As System.Windows.Forms.ComboBox
-    Friend WithEvents Label31 As System.Windows.Forms.Label
-    Friend WithEvents Label33 As System.Windows.Forms.Label
 End Class
