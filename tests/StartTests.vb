@@ -1,16 +1,6 @@
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class StartTests
 
-    ''' <summary>Closes every window and forgets the default instances, as a new start of the program.</summary>
-    Public Shared Sub Restart()
-        For Each f In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
-        Next
-        Global.markun461.My.MyProject.Forms.Form1 = Nothing
-        Messages.Clear()
-        Unexpected.Clear()
-    End Sub
-
     ''' <summary>The licence log at the root of the current directory's drive, as Form1_Load finds it.</summary>
     Public Shared Function LicenceLog() As String
         Return CurDir().Substring(0, 2) & "/markuninfo/markunlog.txt"

@@ -10,10 +10,53 @@ Friend Module Ui
     Public ReadOnly Unexpected As New List(Of String)
     Private ReadOnly answers As New Queue(Of Func(Of Form, Boolean))
     Private WithEvents pump As Timer
+    Private waiting As Form
+    Private waitingSince As Date
 
     Public Function Main() As Form1
         Return Global.markun461.My.MyProject.Forms.Form1
     End Function
+
+    ''' <summary>The program's default form instances (Form3, Form5, Form6 ...).</summary>
+    Public Function Forms() As Global.markun461.My.MyProject.MyForms
+        Return Global.markun461.My.MyProject.Forms
+    End Function
+
+    ''' <summary>A test sheet in tests/data.</summary>
+    Public Function Data(name As String) As String
+        Return Path.Combine(Path.GetDirectoryName(GetType(Ui).Assembly.Location), "data", name)
+    End Function
+
+    ''' <summary>Closes every window and forgets the default instances, as a new start of the program.</summary>
+    Public Sub Restart()
+        For Each f In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
+        Global.markun461.My.MyProject.Forms.Form1 = Nothing
+        Messages.Clear()
+        Unexpected.Clear()
+    End Sub
+
+    ''' <summary>Starts the program as the trial version and confirms the result folder in Form3.</summary>
+    Public Function StartTrial() As Form1
+        Restart()
+        ExpectDialog(Of Dialog4)(Sub(d) d.Cancel_Button.PerformClick())
+        Run(Sub() Main().Show())
+        If Forms.Form3.Visible Then Forms.Form3.OK_Button.PerformClick()
+        Return Main()
+    End Function
+
+    ''' <summary>Reads a key sheet through LinkLabel1; Dialog3's message goes to shown, and answer closes it.</summary>
+    Public Sub ReadKey(sheet As String, answer As Func(Of Dialog3, Button), Optional ByRef shown As String = Nothing)
+        Dim text As String = Nothing
+        ExpectFiles(Main().dlgOpen, Data(sheet))
+        ExpectDialog(Of Dialog3)(Sub(d)
+                                     text = d.Label1.Text
+                                     answer(d).PerformClick()
+                                 End Sub)
+        Run(Sub() Click(Main().LinkLabel1))
+        shown = text
+    End Sub
 
     ''' <summary>Queues an answer: it gets the topmost modal window and says whether it took it.</summary>
     Public Sub Expect(answer As Func(Of Form, Boolean))
@@ -76,9 +119,10 @@ Friend Module Ui
         Dim top = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
         If top Is Nothing OrElse top.Disposing OrElse top.IsDisposed Then Return
         If top.GetType().Name = "MessageBoxForm" AndAlso Not Messages.Contains(MessageText(top)) Then Messages.Add(MessageText(top))
+        If top IsNot waiting Then waiting = top : waitingSince = Date.Now
         If answers.Count > 0 AndAlso answers.Peek()(top) Then
             answers.Dequeue()
-        ElseIf answers.Count = 0 Then
+        ElseIf answers.Count = 0 OrElse Date.Now > waitingSince.AddSeconds(10) Then
             Unexpected.Add(top.GetType().Name & ": " & top.Text & " " & If(top.GetType().Name = "MessageBoxForm", MessageText(top), ""))
             top.DialogResult = DialogResult.Cancel
         End If

@@ -69,8 +69,8 @@ no_errck:
         fnam = seikaifilenam
 ppp:
 
-        ' Cuts everything up to the last backslash, leaving only the file name.
-        iii = InStr(fnam, "\")
+        ' Cuts everything up to the last path separator, leaving only the file name.
+        iii = InStr(fnam, IO.Path.DirectorySeparatorChar)
         If iii > 0 Then
             fnam = Mid(fnam, iii + 1)
             GoTo ppp

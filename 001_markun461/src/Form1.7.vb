@@ -751,7 +751,7 @@ Partial Friend Class Form1
                 ' Directory and extension are stripped to build the name "a_result_of_<name>.jpg".
                 ' The name gets the same "N_" de-duplication as the CSV files.
                 For l = pos To 1 Step -1
-                    If Mid(test_file, l, 1) = "\" Or Mid(test_file, l, 1) = ":" Then
+                    If Mid(test_file, l, 1) = IO.Path.DirectorySeparatorChar Or Mid(test_file, l, 1) = ":" Then
                         test_file = Strings.Right(test_file, pos - l)
                         Exit For
                     End If

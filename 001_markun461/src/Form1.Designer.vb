@@ -704,6 +704,7 @@ Partial Class Form1
         Me.ComboBox2.Items.AddRange(sheet_types)
         Me.ComboBox3.Items.AddRange(sheet_types)
         Me.TabControl1.TabPages.AddRange(New TabPage() {TabPage1, TabPage2})
+        Me.Controls.SetChildIndex(Me.Panel1, 0)
         Me.Controls.SetChildIndex(Me.HScrollBar1, 0)
         Me.Controls.SetChildIndex(Me.PictureBox7, 0)
         Me.Timer1.Interval = 1500
