@@ -41,7 +41,8 @@ set_hyou_size:
         ' Val turns non-numeric text into 0.
         hyou_yoko_su = Val(TextBox9.Text)
         hyou_tate_su = Val(TextBox8.Text)
-
+        ' Putting back an unchanged index raises no event to clear the flag, so it is cleared here.
+        cmbo_path = False
 
     End Sub
 

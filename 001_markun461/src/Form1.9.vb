@@ -164,11 +164,15 @@ Partial Class Form1
 
         cmbo_path = True
         ComboBox3.SelectedIndex = ComboBox2.SelectedIndex
+        Form3.ComboBox3.SelectedIndex = ComboBox1.SelectedIndex
 L0:
         ' The grid size used by get_angle_new and get_pos_x is read from TextBox9 and TextBox8, on
         ' the No path as well.
         hyou_yoko_su = Val(TextBox9.Text)
         hyou_tate_su = Val(TextBox8.Text)
+
+        ' Putting back an unchanged index raises no event to clear the flag, so it is cleared here.
+        cmbo_path = False
 
     End Sub
 
