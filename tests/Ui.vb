@@ -32,7 +32,11 @@ Friend Module Ui
         For Each f In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
         Next
-        Global.markun461.My.MyProject.Forms.Form1 = Nothing
+        ' Mono lists only shown forms in OpenForms: the hidden default instances go too.
+        With Forms()
+            .Form1 = Nothing : .Form2 = Nothing : .Form3 = Nothing : .Form5 = Nothing : .Form6 = Nothing
+            .Dialog1 = Nothing : .Dialog3 = Nothing : .Dialog4 = Nothing : .AboutBox1 = Nothing
+        End With
         Messages.Clear()
         Unexpected.Clear()
     End Sub
