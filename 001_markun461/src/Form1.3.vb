@@ -439,7 +439,7 @@ exit_fn:
         Dim buf_0 As String = ""
 
 
-        all_count = 1 ' 設問数
+        all_count = 0 ' 採点した答案の枚数(試用版は合計10枚まで)
         Form5.DataGridView1.ReadOnly = True
         Form5.DataGridView2.ReadOnly = True
         Label15.Left = GroupBox13.Left

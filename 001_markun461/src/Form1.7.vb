@@ -645,9 +645,9 @@ Partial Friend Class Form1
             ' data row.
             If groupe_cng = False And grid_flg = False Then
 
-                Form5.DataGridView1.ColumnCount = groupe_count + 5
+                set_columns(Form5.DataGridView1, groupe_count + 5)
                 Form5.DataGridView1.RowCount = kekka_su
-                Form5.DataGridView2.ColumnCount = groupe_count + 5
+                set_columns(Form5.DataGridView2, groupe_count + 5)
                 Form5.DataGridView2.RowCount = kekka_su
                 For j = 1 To groupe_count
                     seikai = RTrim(LTrim(Str(groupe(j, 3))))
@@ -670,7 +670,7 @@ Partial Friend Class Form1
                     Form5.DataGridView1.Columns(j + 1).HeaderText = RTrim(LTrim(Str(j)))
                     Form5.DataGridView2.Columns(j + 1).HeaderText = RTrim(LTrim(Str(j)))
                 Next
-                Form5.DataGridView1.Rows.Add(result_mark_text)
+                add_row(Form5.DataGridView1, result_mark_text)
                 Form5.DataGridView1.Columns(groupe_count + 3).HeaderText = "ファイル名"
                 Form5.DataGridView1.Columns(groupe_count + 4).HeaderText = "得点"
 
@@ -681,7 +681,7 @@ Partial Friend Class Form1
                     ' long. A key longer than moji_list (30) makes Substring throw.
                     result_mark_text(j + 1) = moji_list.Substring(0, Len(ListBox1.Items.Item(groupe(j, 1) - 1)))
                 Next
-                Form5.DataGridView2.Rows.Add(result_mark_text)
+                add_row(Form5.DataGridView2, result_mark_text)
                 Form5.DataGridView2.Columns(groupe_count + 3).HeaderText = "ファイル名"
                 Form5.DataGridView2.Columns(groupe_count + 4).HeaderText = "得点"
 
@@ -695,14 +695,14 @@ Partial Friend Class Form1
             ' header rows. This keeps earlier results apart.
             If groupe_cng Then
                 If su < groupe_count + 3 Then
-                    Form5.DataGridView1.ColumnCount = groupe_count + 5
-                    Form5.DataGridView2.ColumnCount = groupe_count + 5
+                    set_columns(Form5.DataGridView1, groupe_count + 5)
+                    set_columns(Form5.DataGridView2, groupe_count + 5)
                 End If
                 For j = 0 To groupe_count + 4
                     result_mark_text(j) = "/"
                 Next
-                Form5.DataGridView1.Rows.Add(result_mark_text)
-                Form5.DataGridView2.Rows.Add(result_mark_text)
+                add_row(Form5.DataGridView1, result_mark_text)
+                add_row(Form5.DataGridView2, result_mark_text)
 
                 For j = 1 To groupe_count
                     result_mark_text(j + 1) = RTrim(LTrim(Str(j)))
@@ -711,8 +711,8 @@ Partial Friend Class Form1
                 result_mark_text(groupe_count + 4) = "得点"
                 result_mark_text(1) = "(配点変更)"
                 result_mark_text(0) = ""
-                Form5.DataGridView1.Rows.Add(result_mark_text)
-                Form5.DataGridView2.Rows.Add(result_mark_text)
+                add_row(Form5.DataGridView1, result_mark_text)
+                add_row(Form5.DataGridView2, result_mark_text)
                 For j = 1 To groupe_count
                     seikai = RTrim(LTrim(Str(groupe(j, 3))))
                     bai = groupe(j, 3)
@@ -727,17 +727,17 @@ Partial Friend Class Form1
                 Next
                 result_mark_text(groupe_count + 1) = ""
                 result_mark_text(groupe_count + 2) = ""
-                Form5.DataGridView1.Rows.Add(result_mark_text)
-                Form5.DataGridView2.Rows.Add(result_mark_text)
+                add_row(Form5.DataGridView1, result_mark_text)
+                add_row(Form5.DataGridView2, result_mark_text)
 
             End If
             groupe_cng = False
 
             ' Column 0 holds the index the new row will get in each grid.
             result_char(0) = Form5.DataGridView1.RowCount - 1
-            Form5.DataGridView1.Rows.Add(result_char)
+            add_row(Form5.DataGridView1, result_char)
             result_mark(0) = Form5.DataGridView2.RowCount - 1
-            Form5.DataGridView2.Rows.Add(result_mark)
+            add_row(Form5.DataGridView2, result_mark)
 
             grid_flg = True
 
@@ -827,5 +827,24 @@ ERR_:
         On Error GoTo 0
         Resume Label_end2
 
+    End Sub
+
+    ''' <summary>
+    ''' Sets the column count of a Form5 grid. Mono's DataGridView (unlike .NET's) throws when a column
+    ''' is added while AutoSizeColumnsMode is AllCells and the grid holds a row (the new row counts),
+    ''' so the columns are added unsized and then sized again as Form5's designer asks.
+    ''' </summary>
+    Private Sub set_columns(ByVal grid As DataGridView, ByVal count As Integer)
+        grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+        grid.ColumnCount = count
+        grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+    End Sub
+
+    ''' <summary>
+    ''' Adds a row to a Form5 grid from the first values, one a column. .NET ignores values past the
+    ''' last column; Mono's Rows.Add does not (it throws or gives the row cells without a column).
+    ''' </summary>
+    Private Sub add_row(ByVal grid As DataGridView, ByVal values As String())
+        grid.Rows.Add(values.Take(grid.ColumnCount).ToArray())
     End Sub
 End Class

@@ -1,0 +1,83 @@
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class ScoringTests
+
+    ''' <summary>Starts the trial, reads key6.png (questions 1-6) and gives each of its six rows 2 points in Form6.</summary>
+    Friend Shared Function KeyWithPoints() As Form1
+        Dim f = StartTrial()
+        ReadKey("key6.png", Function(d) d.OK_Button)
+        Forms.Form6.TextBox1.Text = "2"
+        Forms.Form6.Button4.PerformClick()
+        Forms.Form6.Button1.PerformClick()
+        Return f
+    End Function
+
+    ''' <summary>Picks the sheets in dlgOpen after a click on link and answers the completion message.</summary>
+    Friend Shared Sub Score(link As LinkLabel, ParamArray sheets As String())
+        ExpectFiles(Main().dlgOpen, sheets)
+        ExpectMessage("指定した答案の採点が終了しました。")
+        Run(Sub() Click(link))
+    End Sub
+
+    ''' <summary>A file in this run's result folder (Form3.Label1).</summary>
+    Friend Shared Function Result(name As String) As String
+        Return Path.Combine(Forms.Form3.Label1.Text.Replace("\", "/"), name)
+    End Function
+
+    ''' <summary>The score lines of right6.png (all right) and two_wrong6.png (questions 2 and 4 wrong).</summary>
+    Private Shared Function ScoreLines() As String()
+        Return {" ,配点→, 2, 2, 2, 2, 2, 2,",
+                " 1,'12345,○,○,○,○,○,○,," & Data("right6.png") & ", 12",
+                " 2,'23456,○,×,○,×,○,○,," & Data("two_wrong6.png") & ", 8"}
+    End Function
+
+    ''' <summary>Pixels of the red that saiten_2 draws the score and the ○× in.</summary>
+    Private Shared Function RedPixels(image As String) As Integer
+        Using b As New Bitmap(image)
+            Return Enumerable.Range(0, b.Width * b.Height).Count(Function(i)
+                                                                      Dim c = b.GetPixel(i Mod b.Width, i \ b.Width)
+                                                                      Return c.R > 200 AndAlso c.G < 80 AndAlso c.B < 80
+                                                                  End Function)
+        End Using
+    End Function
+
+    <Test>
+    Public Sub ScoresTheReadableSheetsAndNamesTheBlankPageInErrLog()
+        Dim f = KeyWithPoints()
+        Score(f.LinkLabel15, Data("right6.png"), Data("two_wrong6.png"), Data("blank.png"))
+        Assert.That(File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default), Iz.EqualTo(ScoreLines()))
+        Assert.That(File.ReadAllLines(Result("分析データ.csv"), Text.Encoding.Default),
+                    Iz.EqualTo({"'12345,2,1,3,5,4,1,," & Data("right6.png") & ",", "'23456,2,2,3,1,4,1,," & Data("two_wrong6.png") & ","}))
+        Assert.That(File.ReadAllLines(Result("err_log.csv"), Text.Encoding.Default), Iz.EqualTo({Data("blank.png") & " が読み取れません"}))
+        Assert.That(Messages.Single(), Does.Contain("読み取れない用紙がありました"))
+        Dim grid = Forms.Form5.DataGridView1
+        Assert.That(grid.Rows(1).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value),
+                    Iz.EqualTo({"1", "'12345", "○", "○", "○", "○", "○", "○", Nothing, Data("right6.png"), " 12"}))
+        Assert.That(grid.Rows(2).Cells(10).Value, Iz.EqualTo(" 8"))
+        Assert.That(RedPixels(Result("a_result_of_two_wrong6.jpg")), Iz.GreaterThan(100), "the score and the ○× drawn")
+    End Sub
+
+    <Test>
+    Public Sub ScoresTheSameWithoutTheAnalysisDrawing()
+        Dim f = KeyWithPoints()
+        Score(f.LinkLabel10, Data("right6.png"), Data("two_wrong6.png"))
+        Assert.That(File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default), Iz.EqualTo(ScoreLines()))
+        Assert.That(RedPixels(Result("a_result_of_two_wrong6.jpg")), Iz.EqualTo(0))
+    End Sub
+
+    <Test>
+    Public Sub ScoresTenOfElevenSheetsInTrialMode()
+        Dim f = KeyWithPoints()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim sheets = Enumerable.Range(1, 11).Select(Function(i) Path.Combine(dir, $"s{i:00}.png")).ToArray()
+        For Each s In sheets
+            File.Copy(Data("right6.png"), s)
+        Next
+        ExpectFiles(f.dlgOpen, sheets)
+        ExpectMessage("試用版なので合計１０枚まで採点します。")
+        ExpectMessage("指定した答案の採点が終了しました。")
+        Run(Sub() Click(f.LinkLabel15))
+        Dim lines = File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default)
+        Assert.That(lines.Skip(1).Select(Function(l) l.Split(","c)(9)), Iz.EqualTo(sheets.Take(10)))
+        Directory.Delete(dir, True)
+    End Sub
+End Class
