@@ -140,6 +140,7 @@ Public Class PointsTests
         Run(Sub() Click(f.LinkLabel3))
         Assert.That(f.ListBox1.Items, Iz.EqualTo(rows))
         Assert.That(Groups(f.groupe_count), Iz.EqualTo({"2-2:3"}))
+        Assert.That({f.border_count, f.border_x(1, 1), f.border_x(1, 2), f.border_x(2, 1), f.border_x(2, 2)}, Iz.EqualTo({2, 8, 12, 16, 20}), "frames read back from the drawn sheet")
         Assert.That(File.Exists(Path.Combine(ResultFolder(), "(分析済み)正解画像.jpg")))
         Assert.That(Forms.Form6.Visible, "points window on the blank sheet")
     End Sub

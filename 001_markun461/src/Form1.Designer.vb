@@ -445,6 +445,8 @@ Partial Class Form1
         Me.Label25.Text = "■■■■■"
         Me.Label25.AutoSize = False
         Me.Label25.Font = New Font("MS UI Gothic", 20.0!)
+        ' No mark colour picked: white, as set_ini's col_r/col_g/col_b (save_seikai_data writes this colour).
+        Me.Label25.ForeColor = Color.White
         Me.Panel9.Controls.Add(Me.Label25)
         Me.Button7.SetBounds(5, 100, 90, 28)
         Me.Button7.Text = "決定"
