@@ -39,6 +39,7 @@ Friend Module Ui
         End With
         Messages.Clear()
         Unexpected.Clear()
+        answers.Clear()
     End Sub
 
     ''' <summary>Starts the program as the trial version and confirms the result folder in Form3.</summary>
@@ -91,7 +92,8 @@ Friend Module Ui
                    If Not f.GetType().Name = "DialogForm" Then Return False
                    Dim box = DirectCast(Field(dialog, "fileNameComboBox"), ComboBox)
                    box.Text = If(paths.Length = 1, paths(0), String.Join(" ", paths.Select(Function(p) """" & p & """")))
-                   DirectCast(Field(dialog, "openSaveButton"), Button).PerformClick()
+                   ' Clicked after this tick, so that a question the click asks (overwrite?) is answered too.
+                   f.BeginInvoke(New Action(AddressOf DirectCast(Field(dialog, "openSaveButton"), Button).PerformClick))
                    Return True
                End Function)
     End Sub
