@@ -67,17 +67,13 @@ Public Class ScoringTests
     <Test>
     Public Sub ScoresTenOfElevenSheetsInTrialMode()
         Dim f = KeyWithPoints()
-        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        Dim sheets = Enumerable.Range(1, 11).Select(Function(i) Path.Combine(dir, $"s{i:00}.png")).ToArray()
-        For Each s In sheets
-            File.Copy(Data("right6.png"), s)
-        Next
+        Dim sheets = Copies("right6.png", 11)
         ExpectFiles(f.dlgOpen, sheets)
         ExpectMessage("試用版なので合計１０枚まで採点します。")
         ExpectMessage("指定した答案の採点が終了しました。")
         Run(Sub() Click(f.LinkLabel15))
         Dim lines = File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default)
         Assert.That(lines.Skip(1).Select(Function(l) l.Split(","c)(9)), Iz.EqualTo(sheets.Take(10)))
-        Directory.Delete(dir, True)
+        Directory.Delete(Path.GetDirectoryName(sheets(0)), True)
     End Sub
 End Class

@@ -27,6 +27,16 @@ Friend Module Ui
         Return Path.Combine(Path.GetDirectoryName(GetType(Ui).Assembly.Location), "data", name)
     End Function
 
+    ''' <summary>n copies of a test sheet under new names in a new folder.</summary>
+    Public Function Copies(sheet As String, n As Integer) As String()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim files = Enumerable.Range(1, n).Select(Function(i) Path.Combine(dir, $"{i:00}.png")).ToArray()
+        For Each copy In files
+            File.Copy(Data(sheet), copy)
+        Next
+        Return files
+    End Function
+
     ''' <summary>Closes every window and forgets the default instances, as a new start of the program.</summary>
     Public Sub Restart()
         For Each f In Application.OpenForms.Cast(Of Form).ToList()

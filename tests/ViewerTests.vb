@@ -38,16 +38,12 @@ Public Class ViewerTests
     <Test>
     Public Sub ListsTenOfTwelveFilesInTrialMode()
         Dim f = StartTrial()
-        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-        Dim files = Enumerable.Range(1, 12).Select(Function(i) Path.Combine(dir, $"r{i:00}.png")).ToArray()
-        For Each p In files
-            File.Copy(Data("blank.png"), p)
-        Next
+        Dim files = Copies("blank.png", 12)
         ExpectFiles(f.dlgOpen, files)
         ExpectMessage("試用版につき、表示ファイル数は10以下となります。")
         Run(Sub() Click(f.LinkLabel20))
         Assert.That(Forms.Form2.ListBox1.Items, Iz.EqualTo(files.Take(10)))
         Forms.Form2.Close()
-        Directory.Delete(dir, True)
+        Directory.Delete(Path.GetDirectoryName(files(0)), True)
     End Sub
 End Class
