@@ -65,6 +65,23 @@ Public Class ScoringTests
     End Sub
 
     <Test>
+    Public Sub APointsChangeAddsNewHeaderRowsBeforeTheNextScores()
+        Dim f = KeyWithPoints()
+        Score(f.LinkLabel15, Data("right6.png"))
+        Click(f.LinkLabel13)
+        Forms.Form6.TextBox1.Text = "3"
+        Forms.Form6.Button4.PerformClick()
+        ExpectMessage("配点変更されたので")
+        Run(Sub() Forms.Form6.Button1.PerformClick())
+        Score(f.LinkLabel15, Data("right6.png"))
+        Dim rows = Forms.Form5.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value).ToArray()).ToArray()
+        Assert.That(rows(2), Has.All.EqualTo("/"))
+        Assert.That(rows(3).Skip(1), Iz.EqualTo({"(配点変更)", "1", "2", "3", "4", "5", "6", "/", "ファイル名", "得点"}))
+        Assert.That(rows(4).Skip(1), Iz.EqualTo({"(配点変更)", "3", "3", "3", "3", "3", "3", "/", "", ""}))
+        Assert.That(rows(5)(10), Iz.EqualTo(" 18"))
+    End Sub
+
+    <Test>
     Public Sub ScoresTenOfElevenSheetsInTrialMode()
         Dim f = KeyWithPoints()
         Dim sheets = Copies("right6.png", 11)

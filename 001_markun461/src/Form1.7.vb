@@ -725,8 +725,8 @@ Partial Friend Class Form1
                     End If
                     result_mark_text(j + 1) = seikai
                 Next
-                result_mark_text(groupe_count + 1) = ""
-                result_mark_text(groupe_count + 2) = ""
+                result_mark_text(groupe_count + 3) = ""
+                result_mark_text(groupe_count + 4) = ""
                 add_row(Form5.DataGridView1, result_mark_text)
                 add_row(Form5.DataGridView2, result_mark_text)
 
