@@ -17,7 +17,7 @@ Public Class KeyTests
         Assert.That(rows.Skip(5), Has.All.Match("^0+$"))
         Assert.That(f.border_count, Iz.EqualTo(2))
         Assert.That({f.border_x(1, 1), f.border_x(1, 2), f.border_x(2, 1), f.border_x(2, 2)}, Iz.EqualTo({8, 12, 16, 20}))
-        Dim analysed = Path.Combine(Forms.Form3.Label1.Text.Replace("\", "/"), "(分析済み)key.png")
+        Dim analysed = Path.Combine(ResultFolder(), "(分析済み)key.png")
         Assert.That(File.Exists(analysed), analysed)
         Assert.That(shown, Does.Contain(Forms.Form3.Label1.Text & "\(分析済み)key.png"))
         Assert.That(Application.OpenForms.OfType(Of Form6).Any(), Iz.False, "Cancel in Dialog3 discards")

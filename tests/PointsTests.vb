@@ -34,11 +34,6 @@ Public Class PointsTests
         Return Enumerable.Range(1, n).Select(Function(i) $"{f.groupe(i, 1)}-{f.groupe(i, 2)}:{f.groupe(i, 3)}").ToArray()
     End Function
 
-    ''' <summary>This start's result folder (Form3.Label1), where the program writes its files.</summary>
-    Private Shared Function ResultFolder() As String
-        Return Forms.Form3.Label1.Text.Replace("\", "/")
-    End Function
-
     <Test>
     Public Sub GivesADraggedRowItsPointsAndEnablesScoring()
         Dim f = StartTrial()

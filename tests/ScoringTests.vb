@@ -20,7 +20,7 @@ Public Class ScoringTests
 
     ''' <summary>A file in this run's result folder (Form3.Label1).</summary>
     Friend Shared Function Result(name As String) As String
-        Return Path.Combine(Forms.Form3.Label1.Text.Replace("\", "/"), name)
+        Return Path.Combine(ResultFolder(), name)
     End Function
 
     ''' <summary>The score lines of right6.png (all right) and two_wrong6.png (questions 2 and 4 wrong).</summary>

@@ -27,6 +27,11 @@ Friend Module Ui
         Return Path.Combine(Path.GetDirectoryName(GetType(Ui).Assembly.Location), "data", name)
     End Function
 
+    ''' <summary>This start's result folder (Form3.Label1), where the program writes its files.</summary>
+    Public Function ResultFolder() As String
+        Return Forms.Form3.Label1.Text.Replace("\", "/")
+    End Function
+
     ''' <summary>n copies of a test sheet under new names in a new folder.</summary>
     Public Function Copies(sheet As String, n As Integer) As String()
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
