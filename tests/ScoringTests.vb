@@ -54,6 +54,15 @@ Public Class ScoringTests
                     Iz.EqualTo({"1", "'12345", "○", "○", "○", "○", "○", "○", Nothing, Data("right6.png"), " 12"}))
         Assert.That(grid.Rows(2).Cells(10).Value, Iz.EqualTo(" 8"))
         Assert.That(RedPixels(Result("a_result_of_two_wrong6.jpg")), Iz.GreaterThan(100), "the score and the ○× drawn")
+        ' 読み取れなかった答案を見る: the list stands in front of the guide picture until 閉じる.
+        Dim steps = {f.GroupBox11, f.GroupBox12, f.GroupBox13}
+        Click(f.LinkLabel8)
+        Assert.That(ChildAt(f.GroupBox15), Iz.SameAs(f.GroupBox15))
+        Assert.That(f.ListBox3.Items, Iz.EqualTo({Data("blank.png")}))
+        Assert.That(steps.Select(Function(g) g.Enabled), Has.All.False)
+        f.Button13.PerformClick()
+        Assert.That(f.GroupBox15.Visible, Iz.False)
+        Assert.That(steps.Select(Function(g) g.Enabled), Has.All.True)
     End Sub
 
     <Test>

@@ -73,22 +73,11 @@ Public Class SettingsPanelTests
     End Sub
 
     <Test>
-    Public Sub UnreadSheetsGroupOpensOverTheStepsAndClosesAgain()
-        Dim f = StartTrial()
-        Dim steps = {f.GroupBox11, f.GroupBox12, f.GroupBox13}
-        Click(f.LinkLabel8)
-        Assert.That(f.GroupBox15.Visible)
-        Assert.That(steps.Select(Function(g) g.Enabled), Has.All.False)
-        f.Button13.PerformClick()
-        Assert.That(f.GroupBox15.Visible, Iz.False)
-        Assert.That(steps.Select(Function(g) g.Enabled), Has.All.True)
-    End Sub
-
-    <Test>
     Public Sub SurveyModeShowsItsStepsAndFormFivesMarkView()
         Dim f = StartTrial()
         f.RadioButton11.Checked = True
         Assert.That(f.Panel7.Visible AndAlso Forms.Form5.RadioButton2.Checked)
+        Assert.That(ChildAt(f.LinkLabel6), Iz.SameAs(f.Panel7), "the survey steps in front of the test steps")
         Click(f.LinkLabel24)
         Assert.That(f.TabControl1.Visible AndAlso f.LinkLabel16.Text = "パネルを表示しない")
         f.RadioButton10.Checked = True

@@ -168,6 +168,15 @@ Friend Module Ui
         Return o.GetType().InvokeMember(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.InvokeMethod Or BindingFlags.GetField Or BindingFlags.GetProperty, Nothing, o, args)
     End Function
 
+    ''' <summary>The visible child of the main window that a click near c's top left corner reaches, once the splash (PictureBox7) is gone.</summary>
+    Public Function ChildAt(c As Control) As Control
+        Dim until = Date.Now.AddSeconds(5)
+        Do While Not Main().PictureBox7.IsDisposed AndAlso Date.Now < until
+            Settle()
+        Loop
+        Return Main().GetChildAtPoint(Main().PointToClient(c.PointToScreen(New Point(5, 5))), GetChildAtPointSkip.Invisible)
+    End Function
+
     ''' <summary>A click on a link label, as the mouse gives it.</summary>
     Public Sub Click(link As LinkLabel)
         Invoke(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(link.Links(0)))

@@ -288,6 +288,7 @@ Partial Class Form1
         Me.Label37.SetBounds(325, 25, 45, 20)
         Me.Label37.Text = "マス"
         Me.GroupBox14.Controls.Add(Me.Label37)
+        Me.Controls.Add(Me.Panel7)
         Me.GroupBox11.SetBounds(10, 160, 330, 165)
         Me.GroupBox11.Text = "1. 正解と配点"
         Me.Controls.Add(Me.GroupBox11)
@@ -332,7 +333,6 @@ Partial Class Form1
         Me.Panel7.SetBounds(10, 160, 330, 355)
         Me.Panel7.Visible = False
         Me.Panel7.BorderStyle = BorderStyle.FixedSingle
-        Me.Controls.Add(Me.Panel7)
         Me.LinkLabel6.SetBounds(10, 10, 310, 22)
         Me.LinkLabel6.Text = "1. アンケート用紙の画像を読み取る"
         Me.Panel7.Controls.Add(Me.LinkLabel6)
@@ -377,11 +377,11 @@ Partial Class Form1
         Me.LinkLabel23.Text = "結果の表について（ヘルプ）"
         Me.Controls.Add(Me.LinkLabel23)
         Me.PictureBox6.SetBounds(375, 160, 330, 355)
+        Me.Controls.Add(Me.GroupBox15)
         Me.Controls.Add(Me.PictureBox6)
         Me.GroupBox15.SetBounds(375, 160, 330, 355)
         Me.GroupBox15.Text = "読み取れなかった答案"
         Me.GroupBox15.Visible = False
-        Me.Controls.Add(Me.GroupBox15)
         Me.ListBox3.SetBounds(10, 22, 310, 280)
         Me.ListBox3.HorizontalScrollbar = True
         Me.GroupBox15.Controls.Add(Me.ListBox3)
