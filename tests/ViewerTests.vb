@@ -1,18 +1,29 @@
-Imports System.Drawing.Printing
-
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class ViewerTests
 
-    ''' <summary>Pages Form2 prints of its selected files, each drawn on a bitmap (Mono's PrintDocument.Print needs a printer).</summary>
-    Private Shared Function PrintedPages(v As Form2) As Integer
-        Dim e As PrintPageEventArgs
-        Do
-            Using b As New Bitmap(850, 1100), g = Graphics.FromImage(b)
-                e = New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), New PageSettings())
-                v.PrintDocument1_PrintPage(v.PrintDocument1, e)
-            End Using
-            PrintedPages += 1
-        Loop While e.HasMorePages AndAlso PrintedPages < 100
+    ''' <summary>What a command prints.</summary>
+    Private Shared Function Output(command As String, args As String) As String
+        Using p = Process.Start(New ProcessStartInfo(command, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return p.StandardOutput.ReadToEnd()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Runs print and counts the pages of the new PDF that the stand-in printer (cups-pdf) makes in
+    ''' PDF_DIR, once CUPS has no job left.
+    ''' </summary>
+    Private Shared Function PrintedPages(print As Action) As Integer
+        Dim folder = Environment.GetEnvironmentVariable("PDF_DIR")
+        Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
+        print()
+        Dim pdf As String = Nothing
+        Dim until = Date.Now.AddSeconds(60)
+        Do While (pdf Is Nothing OrElse Output("lpstat", "-o") <> "") AndAlso Date.Now < until
+            Threading.Thread.Sleep(200)
+            If Directory.Exists(folder) Then pdf = Directory.GetFiles(folder, "*.pdf").Except(before).FirstOrDefault()
+        Loop
+        Assert.That(pdf, Iz.Not.Null, "no new PDF in " & folder)
+        Return CInt(Text.RegularExpressions.Regex.Match(Output("pdfinfo", """" & pdf & """"), "Pages:\s+(\d+)").Groups(1).Value)
     End Function
 
     <Test>
@@ -30,7 +41,7 @@ Public Class ViewerTests
         Assert.That(v.PictureBox1.Image.Size, Iz.EqualTo(New Size(1036, 1640)), "key_turned.png is upright")
         v.Button3.PerformClick()
         Assert.That(v.ListBox1.SelectedItems, Iz.EqualTo(picked))
-        Assert.That(PrintedPages(v), Iz.EqualTo(3))
+        Assert.That(PrintedPages(AddressOf v.Button1.PerformClick), Iz.EqualTo(3))
         v.Close()
         Assert.That(f.Enabled)
     End Sub

@@ -29,11 +29,9 @@ Public Class Form2
     End Sub
 
     ''' <summary>
-    ''' Draws one selected file per page, scaled to fit the margins with its aspect ratio kept. It
-    ''' starts again from the first file after the last page, so it can also be called directly
-    ''' with a PrintPageEventArgs on any Graphics until HasMorePages is False.
+    ''' Draws one selected file per page, scaled to fit the margins with its aspect ratio kept.
     ''' </summary>
-    Friend Sub PrintDocument1_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+    Private Sub PrintDocument1_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim img As Image = Image.FromFile(ListBox1.SelectedItems(print_no))
         Dim r As Rectangle = e.MarginBounds
         Dim s As Double = Math.Min(r.Width / img.Width, r.Height / img.Height)
@@ -41,7 +39,6 @@ Public Class Form2
         img.Dispose()
         print_no = print_no + 1
         e.HasMorePages = print_no < ListBox1.SelectedItems.Count
-        If Not e.HasMorePages Then print_no = 0
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
