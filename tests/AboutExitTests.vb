@@ -71,10 +71,7 @@ Public Class AboutExitTests
     Public Sub SplashShowsAtStartAndTheFirstTickHidesIt()
         Dim f = StartTrial()
         Assert.That(f.PictureBox7.Visible)
-        Dim until = Date.Now.AddSeconds(5)
-        Do While Not f.PictureBox7.IsDisposed AndAlso Date.Now < until
-            Settle()
-        Loop
+        WaitForSplash()
         Assert.That(f.PictureBox7.IsDisposed AndAlso Not f.Timer1.Enabled)
     End Sub
 

@@ -168,12 +168,17 @@ Friend Module Ui
         Return o.GetType().InvokeMember(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.InvokeMethod Or BindingFlags.GetField Or BindingFlags.GetProperty, Nothing, o, args)
     End Function
 
-    ''' <summary>The visible child of the main window that a click near c's top left corner reaches, once the splash (PictureBox7) is gone.</summary>
-    Public Function ChildAt(c As Control) As Control
+    ''' <summary>Lets events run until Timer1 has disposed the splash (PictureBox7), for at most 5 seconds.</summary>
+    Public Sub WaitForSplash()
         Dim until = Date.Now.AddSeconds(5)
         Do While Not Main().PictureBox7.IsDisposed AndAlso Date.Now < until
             Settle()
         Loop
+    End Sub
+
+    ''' <summary>The visible child of the main window that a click near c's top left corner reaches, once the splash is gone.</summary>
+    Public Function ChildAt(c As Control) As Control
+        WaitForSplash()
         Return Main().GetChildAtPoint(Main().PointToClient(c.PointToScreen(New Point(5, 5))), GetChildAtPointSkip.Invisible)
     End Function
 
