@@ -30,6 +30,27 @@ Public Class KeyTests
         Assert.That(f.ListBox1.Items.Cast(Of String).Take(5), Iz.EqualTo(Marked))
     End Sub
 
+    ''' <summary>Cells 30 x 15 pixels, turned 0.8 degrees: under a degree, so read without correction.</summary>
+    <Test>
+    Public Sub ReadsAKeyTiltedUnderADegreeWithCellsWiderThanHigh()
+        Dim f = StartTrial()
+        ReadKey("key_tilted.png", Function(d) d.Cancel_Button)
+        Assert.That({f.border_x(1, 1), f.border_x(1, 2), f.border_x(2, 1), f.border_x(2, 2)}, Iz.EqualTo({8, 12, 16, 20}))
+        Assert.That(f.ListBox1.Items.Cast(Of String).Take(5), Iz.EqualTo(Marked))
+    End Sub
+
+    <Test>
+    Public Sub CancelInTheOpenDialogLeavesTheWindowUsable()
+        Dim f = StartTrial()
+        Expect(Function(w)
+                   If Not w.GetType().Name = "DialogForm" Then Return False
+                   w.DialogResult = DialogResult.Cancel
+                   Return True
+               End Function)
+        Run(Sub() Click(f.LinkLabel1))
+        Assert.That(f.Enabled AndAlso f.LinkLabel1.Enabled)
+    End Sub
+
     <Test>
     Public Sub RefusesABlankPageAndGivesTheWindowBack()
         Dim f = StartTrial()

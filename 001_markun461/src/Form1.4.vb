@@ -120,7 +120,7 @@ Partial Friend Class Form1
         col_g = 255
         col_b = 255
         x = ""
-        Input(1, x)
+        If Not EOF(1) Then Input(1, x)
         If x = "hsv" Then
             Input(1, x)
             col_r = Val(x)
@@ -171,6 +171,7 @@ L0:
         get_angle_flg = False
         draw_lbl_flg = False
         PictureBox1.Enabled = False
+        If ret_val = DialogResult.Cancel Then Exit Sub
 
         ' Picking the file already held in fnam keeps the image that is loaded and skips reloading
         ' it.
@@ -184,7 +185,7 @@ L0:
         End If
         seikaifilenam = dlgOpen.FileName
 
-        If bmp_set_flg Then
+        If bmp_set_flg And Not bmp Is pctSource.Image Then
             bmp.Dispose()
         End If
         ' From here bmp and pctSource.Image are the same object.
@@ -334,6 +335,7 @@ L0:
         pctSource.Refresh()
         disp_seikai_set(False)
         imsg = New Bitmap(pctSource.Width, pctSource.Height)
+        imsg.Dispose()
         imsg = pctSource.Image
         g = System.Drawing.Graphics.FromImage(pctSource.Image)
         disp_seikai_set(True)
@@ -407,7 +409,7 @@ L0:
         seikaifilenam = fnam
         pctSource.Refresh()
         g.Dispose()
-        imsg.Dispose()
+        If Not imsg Is pctSource.Image Then imsg.Dispose()
     End Sub
     Private Sub paint_black_1_cell(i As Integer, j As Integer)
         Dim x, y, dot_x, dot_y As Integer
@@ -459,6 +461,7 @@ L0:
             paint_black_1_cell(border_x(i, 1), hyou_tate_su)
             paint_black_1_cell(border_x(i, 2), hyou_tate_su)
         Next
+        imsg.Dispose()
         imsg = pctSource.Image
         g = System.Drawing.Graphics.FromImage(pctSource.Image)
         disp_seikai_set(True)
@@ -517,7 +520,7 @@ L0:
         seikaifilenam = fnam
         pctSource.Refresh()
         g.Dispose()
-        imsg.Dispose()
+        If Not imsg Is pctSource.Image Then imsg.Dispose()
     End Sub
     Private Sub read_seikai()
         Dim i, j, k, x, y As Integer

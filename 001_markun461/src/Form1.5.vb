@@ -425,6 +425,7 @@ L1:
             Dim bmp2 As New Bitmap(imageDest.Width, imageDest.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             pic = Graphics.FromImage(bmp2)
             pic.DrawImage(imageDest, rectF)
+            pic.Dispose()
             pctSource.Image = bmp2
             'pictureboxに表示
             pctSource.Refresh()
@@ -575,7 +576,7 @@ L1:
             For f = 1 To 4
                 For g = 0 To 8
                     For k = -8 To 8
-                        If corner_x(f) > 0 And corner_y(f) > 0 And corner_x(f) < bmp.Width And corner_y(f) < bmp.Height Then
+                        If corner_x(f) + g > 0 And corner_y(f) + k > 0 And corner_x(f) + g < bmp.Width And corner_y(f) + k < bmp.Height Then
                             bmp.SetPixel(corner_x(f) + g, corner_y(f) + k, Drawing.Color.Green)
                         End If
                     Next
@@ -658,8 +659,8 @@ ERR_H:
                 j = Int((R + G + b) / 3.0)
                 bit(100 + i) = j
             Next
-            For i = 101 To 200
-                For j = i + 1 To 200
+            For i = 1 To 100
+                For j = i + 1 To 100
                     k = bit(i)
                     If k < bit(j) Then
                         bit(i) = bit(j)
@@ -670,7 +671,7 @@ ERR_H:
             Next
             '↑おおきい順に並べる
             k = 0
-            ' def_white is the mean of bit(1) to bit(80), the first 80 row samples.
+            ' def_white is the mean of bit(1) to bit(80), the 80 lightest row samples.
             For i = 1 To 80
                 k = k + bit(i)
             Next

@@ -631,7 +631,7 @@ L2:
         a1 = corner_x(2) - 0.3 * t_lx
 
         t_ax = a1 - corner_x(2)
-        t_ay = t_ax * uuy(2) / d2 + corner_y(2) + 1
+        t_ay = t_ax * uuy(2) / t_lx + corner_y(2) + 1
         sum = 0
         For k2 = 1 To d2
             t_bx = a1
@@ -656,7 +656,7 @@ L2:
             Do While sum <= g_denominator And a1 < corner_x(3) + t_lx / 3
                 a1 = a1 + 1
                 t_ax = a1 - corner_x(2)
-                t_ay = t_ax * uuy(2) / d2 + corner_y(2) + 1
+                t_ay = t_ax * uuy(2) / t_lx + corner_y(2) + 1
                 sum = 0
                 For k2 = 1 To d2
                     t_bx = a1
@@ -678,7 +678,7 @@ L2:
 
                 a1 = a1 + 1
                 t_ax = a1 - corner_x(2)
-                t_ay = t_ax * uuy(2) / d2 + corner_y(2) + 1
+                t_ay = t_ax * uuy(2) / t_lx + corner_y(2) + 1
                 sum = 0
                 For k2 = 1 To d2
                     t_bx = a1
