@@ -128,6 +128,8 @@ Public Class PointsTests
         Dim c = f.Label25.ForeColor
         Dim expected = {"5", "2", "8", "12", "16", "20", "60"}.Concat(rows).Concat({"1", "2", "2", "3", "hsv", CStr(c.R), CStr(c.G), CStr(c.B)})
         Assert.That(File.ReadAllLines(saved).Select(Function(l) l.Trim()), Iz.EqualTo(expected))
+        ' An orange mark colour (255,128,0): its hue is 60 * (1 - 128) / 254 = -30, that is 330.
+        File.WriteAllLines(saved, File.ReadAllLines(saved).Take(expected.Count() - 3).Concat({"255", "128", "0"}))
 
         f = StartTrial()
         f.ComboBox3.SelectedIndex = 0
@@ -138,6 +140,33 @@ Public Class PointsTests
         Assert.That({f.border_count, f.border_x(1, 1), f.border_x(1, 2), f.border_x(2, 1), f.border_x(2, 2)}, Iz.EqualTo({2, 8, 12, 16, 20}), "frames read back from the drawn sheet")
         Assert.That(File.Exists(Path.Combine(ResultFolder(), "(分析済み)正解画像.jpg")))
         Assert.That(Forms.Form6.Visible, "points window on the blank sheet")
+        Assert.That(Field(f, "color_h"), Iz.EqualTo(330))
+
+        ' A file that ends after the groups, with no colour: the groups load, the colour stays white.
+        File.WriteAllLines(saved, File.ReadAllLines(saved).Take(expected.Count() - 4))
+        f = StartTrial()
+        f.ComboBox3.SelectedIndex = 0
+        ExpectFiles(f.dlgOpen, saved)
+        Run(Sub() Click(f.LinkLabel3))
+        Assert.That(Groups(f.groupe_count), Iz.EqualTo({"2-2:3"}))
+        Assert.That(Field(f, "color_h"), Iz.EqualTo(255))
+    End Sub
+
+    <Test>
+    Public Sub SaysWhenTheBlankSheetTemplateIsMissing()
+        Dim f = StartTrial()
+        Dim template = Path.Combine(Application.StartupPath, "mksheet00.jpg")
+        f.ComboBox3.SelectedIndex = 0
+        Dim away = Path.GetTempFileName()
+        File.Copy(template, away, True)
+        File.Delete(template)
+        Try
+            ExpectMessage("指定したファイルがないか他のプログラムで使用中のため、開くことができません。")
+            Run(Sub() Click(f.LinkLabel3))
+        Finally
+            File.Move(away, template)
+        End Try
+        Assert.That(f.Enabled)
     End Sub
 
     <Test>

@@ -215,7 +215,7 @@ Exit_jmp:
         buf = ""
         CR = ""
 
-        Input(1, buf)
+        buf = LineInput(1)
         buf = RTrim(LTrim(buf))
         Form3.TextBox2.Text = buf
         Input(1, buf)

@@ -60,6 +60,12 @@ no_errck:
                 ProgressBar1.Value = ii
                 Exit For
             End If
+            ' chk_gyou has already shown why the row could not be read.
+            If buf = "[初期設定異常]" Or buf = "[枠外指定]" Then
+                TabControl1.Enabled = True
+                Me.Enabled = True
+                Exit Sub
+            End If
             ' The form is disabled only after the first row has been read. DoEvents lets the list
             ' and the progress bar repaint while reading goes on.
             Me.Enabled = False       '処理中は入力を受付けない
@@ -428,6 +434,9 @@ no_chk:
             g.DrawLine(Pens.Black, i0 + 2, y, i0 + 2, i1)
             x = x + 1
         Loop While x <= 255
+        sf.Dispose()
+        sf2.Dispose()
+        brush.Dispose()
 
     End Sub
     Private Sub Form1_Resize(sender As Object, e As EventArgs) Handles Me.Resize
@@ -634,7 +643,9 @@ ppo:
 ghj:
 
         ' 選択した項目により読込み
+        On Error GoTo ppo
         pctSource.Image = Drawing.Image.FromFile(Application.StartupPath & fn(i))
+        On Error GoTo 0
 
         index_to_bmp()
         Call read_seikai_data_file()
@@ -687,7 +698,7 @@ ghj:
         dst_bmp = New Bitmap(pctSource.Image)
         g = Graphics.FromImage(dst_bmp)
 
-        g.FillRectangle(Brushes.White, 0, 0, dst_bmp.Width - 1, bmp.Height - 1)
+        g.FillRectangle(Brushes.White, 0, 0, dst_bmp.Width, dst_bmp.Height)
 
         ProgressBar1.ForeColor = Color.Red
         ProgressBar1.Maximum = org_bmp.Width
@@ -822,6 +833,7 @@ ghj:
         rectfSize = New RectangleF(0, 0, dblRatio * bmpMain.Width, dblRatio *
          bmpMain.Height)
         g.DrawImage(bmpMain, rectfSize)
+        g.Dispose()
         '新しいイメージを元のPictureBoxに表示
         pctSource.Image = bmpNew
         ' The old image is disposed only after pctSource shows the new one.

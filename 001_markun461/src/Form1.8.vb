@@ -203,7 +203,7 @@ Partial Friend Class Form1
         save_oksw = dlgSave.ShowDialog()
 
         If save_oksw = DialogResult.Cancel Then
-            Exit Sub
+            GoTo put_back
         End If
 
         put_file_path = dlgSave.FileName
@@ -256,6 +256,7 @@ Partial Friend Class Form1
 
         MsgBox("正解・配点情報を " + put_file_path + "　に保存しました", , "正解・配点情報保存終了")
 
+put_back:
         dlgSave.FileName = str_wk
         dlgSave.Filter = str_wk_2
         dlgSave.InitialDirectory = str_wk_3
@@ -419,7 +420,7 @@ Partial Friend Class Form1
             Case 1
                 If col_g_wk = col_b_wk Then
                     col_h = 0
-                ElseIf col_max_pos = col_min Then
+                ElseIf col_max = col_min Then
                     col_h = 900
                 Else
                     col_h = 60 * ((col_b_wk - col_g_wk) / (col_max - col_min))
@@ -427,7 +428,7 @@ Partial Friend Class Form1
             Case 2
                 If col_r_wk = col_b_wk Then
                     col_h = 240
-                ElseIf col_max_pos = col_min Then
+                ElseIf col_max = col_min Then
                     col_h = 900
                 Else
                     col_h = 60 * (col_r_wk - col_b_wk) / (col_max - col_min) + 240
@@ -435,7 +436,7 @@ Partial Friend Class Form1
             Case 3
                 If col_r_wk = col_g_wk Then
                     col_h = 120
-                ElseIf col_max_pos = col_min Then
+                ElseIf col_max = col_min Then
                     col_h = 900
                 Else
                     col_h = 60 * (col_g_wk - col_r_wk) / (col_max - col_min) + 120
@@ -461,11 +462,10 @@ Partial Friend Class Form1
             pctSource.Image.Dispose()
             pctSource.Image = Image.FromFile(seikaifilenam)
 
-            ' Maps the click from control coordinates to image pixels, rounding half up. For
-            ' example, a 2000-pixel-wide image in a 500-wide box clicked at x = 100 gives pixel
-            ' 400.
-            org_x2 = Int(e.X * pctSource.Image.Width / pctSource.Width + 0.5)
-            org_y2 = Int(e.Y * pctSource.Image.Height / pctSource.Height + 0.5)
+            ' Maps the click from control coordinates to the image pixel under it. For example, a
+            ' 2000-pixel-wide image in a 500-wide box clicked at x = 100 gives pixel 400.
+            org_x2 = Int(e.X * pctSource.Image.Width / pctSource.Width)
+            org_y2 = Int(e.Y * pctSource.Image.Height / pctSource.Height)
 
             set_bit = New Bitmap(pctSource.Image)
             getcol = set_bit.GetPixel(org_x2, org_y2)
