@@ -38,6 +38,11 @@ Public Class PointsTests
     Public Sub GivesADraggedRowItsPointsAndEnablesScoring()
         Dim f = StartTrial()
         ReadKey("key.png", Function(d) d.OK_Button)
+        ' A click left of the frame, at image x 2, selects nothing.
+        Dim p = Forms.Form6.pctSource00, x = CInt(2 * p.Width / p.Image.Width)
+        Assert.That(CInt(x * p.Image.Width / p.Width), Iz.EqualTo(2))
+        Invoke(p, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, 10, 0))
+        Invoke(p, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, 10, 0))
         Points(2, 2, "3")
         Forms.Form6.Button1.PerformClick()
         Assert.That(f.groupe_count, Iz.EqualTo(1))

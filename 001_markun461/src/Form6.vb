@@ -402,7 +402,6 @@ Public Class Form6
 
         get_no_of_cell.cell_i = i
         get_no_of_cell.cell_j = j
-        If pict_x = 2 Then End
 
     End Function
     Private Function get_bit_zahyou(ByVal cell As cell_poit) As bit_zahyou
