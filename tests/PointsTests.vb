@@ -74,6 +74,15 @@ Public Class PointsTests
     End Sub
 
     <Test>
+    Public Sub ADragUpToAnEarlierRowGroupsAsADragDown()
+        Dim f = StartTrial()
+        ReadKey("key.png", Function(d) d.OK_Button)
+        Points(4, 2, "3")
+        Forms.Form6.Button1.PerformClick()
+        Assert.That(Groups(f.groupe_count), Iz.EqualTo({"2-4:3"}))
+    End Sub
+
+    <Test>
     Public Sub SplitsAGroupAndExcludesARowFromReading()
         Dim f = StartTrial()
         ReadKey("key.png", Function(d) d.OK_Button)

@@ -1029,6 +1029,12 @@ okok:
             Me.end_cell = Me.start_cell
 
             Me.groupe_handle2 = Me.get_g_no(Me.start_cell)
+            ' A drag up to an earlier group selects the same groups as a drag down to it.
+            If Me.groupe_handle2 > 0 And Me.groupe_handle2 < Me.groupe_handle1 Then
+                g3 = Me.groupe_handle1
+                Me.groupe_handle1 = Me.groupe_handle2
+                Me.groupe_handle2 = g3
+            End If
 
             For ll = Me.l_groupe(Me.groupe_handle1, 1) To Me.l_groupe(Me.groupe_handle2, 2)
 10:
