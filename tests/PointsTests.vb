@@ -83,7 +83,7 @@ Public Class PointsTests
     End Sub
 
     <Test>
-    Public Sub SplitsAGroupAndExcludesARowFromReading()
+    Public Sub SplitsAGroupAndExcludesAGroupFromReading()
         Dim f = StartTrial()
         ReadKey("key.png", Function(d) d.OK_Button)
         Points(1, 3, "6")
@@ -91,6 +91,7 @@ Public Class PointsTests
                        d.RadioButton6.Checked = True
                        d.OK_Button.PerformClick()
                    End Sub)
+        Points(4, 5, "2")
         Drag(5, 5, Sub(d)
                        d.RadioButton2.Checked = True
                        d.OK_Button.PerformClick()
@@ -98,7 +99,7 @@ Public Class PointsTests
         Points(3, 3, "4")
         Forms.Form6.Button1.PerformClick()
         Assert.That(Groups(f.groupe_count), Iz.EqualTo({"3-3:4"}), "rows 1-3 split into 0-point rows")
-        Assert.That(f.ListBox1.Items(4), Does.Match("^0+$"), "row 5 no longer read")
+        Assert.That({f.ListBox1.Items(3), f.ListBox1.Items(4)}, Has.All.Match("^0+$"), "rows 4-5 no longer read")
     End Sub
 
     <Test>

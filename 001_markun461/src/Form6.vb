@@ -1147,10 +1147,9 @@ okok:
                 msss = Val(Dialog1.TextBox1.Text)
 
                 ' -7777 marks the rows as not read by writing an all-zero flag string, then falls
-                ' through to the -999 split. The loop stops at the first row of the last selected
-                ' group.
+                ' through to the -999 split.
                 If msss = -7777 Then
-                    For ii = Me.l_groupe(Me.groupe_handle1, 1) To Me.l_groupe(Me.groupe_handle2, 1)
+                    For ii = Me.l_groupe(Me.groupe_handle1, 1) To Me.l_groupe(Me.groupe_handle2, 2)
                         Form1.ListBox1.Items.Item(ii - 1) = "0000000000"
                     Next ii
                     msss = -999
