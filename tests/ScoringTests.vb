@@ -1,10 +1,10 @@
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class ScoringTests
 
-    ''' <summary>Starts the trial, reads key6.png (questions 1-6) and gives each of its six rows 2 points in Form6.</summary>
-    Friend Shared Function KeyWithPoints() As Form1
+    ''' <summary>Starts the trial, reads key (key6.png: questions 1-6) and gives each of its read rows 2 points in Form6.</summary>
+    Friend Shared Function KeyWithPoints(Optional key As String = "key6.png") As Form1
         Dim f = StartTrial()
-        ReadKey("key6.png", Function(d) d.OK_Button)
+        ReadKey(key, Function(d) d.OK_Button)
         Forms.Form6.TextBox1.Text = "2"
         Forms.Form6.Button4.PerformClick()
         Forms.Form6.Button1.PerformClick()

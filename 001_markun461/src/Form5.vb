@@ -286,7 +286,7 @@ Public Class Form5
         ComboBox1.Items.Clear()
         For j As Integer = 0 To 9
             cmb_nam = cmbo_text(j)
-            ComboBox1.Items.Add(cmb_nam.Substring(0, list_len))
+            ComboBox1.Items.Add(Strings.Left(cmb_nam, list_len))
         Next
         Panel2.Show()
     End Sub
