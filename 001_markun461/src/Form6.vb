@@ -716,10 +716,13 @@ okok:
             p_2.Width = 4
             p_1.Width = 4
             p_3.Width = 4
+            Dim loaded As Image = Me.pctSource00.Image
             Me.pctSource00.Image = Form1.pctSource.Image
+            ' Before the first bitmap the picture showed the image that Form6_Load read from the file.
+            If bmp Is Nothing Then loaded.Dispose()
             ' flg stays True while the bitmap is rebuilt, so Paint returns early instead of
             ' drawing over a half-built image.
-            If flg = True Then
+            If bmp IsNot Nothing Then
                 bmp.Dispose()
             End If
             bmp = New Bitmap(Me.pctSource00.Image)
@@ -964,10 +967,14 @@ okok:
             c_height = Int(10.2 * (Km_hei / f.Height) + 0.5)
             f.Dispose()
             f = New System.Drawing.Font("ＭＳ ゴシック", c_height, FontStyle.Bold)
+            gr.Dispose()
             Me.pctSource00.Image = bmp
             flg = False
 
+            p_1.Dispose()
+            p_2.Dispose()
             p_3.Dispose()
+            f.Dispose()
         End With
     End Sub
 
@@ -1347,9 +1354,6 @@ step_2:
         Dim h2 As Single
         Dim x_1 As Integer
         Dim x_2 As Integer
-        Dim f4 As System.Drawing.Font
-        Dim p1 As System.Drawing.Pen
-        Dim p2 As System.Drawing.Pen
         Dim c_line_0 As Integer
         Dim c_line_1 As Integer
         Dim aa As String
@@ -1358,136 +1362,134 @@ step_2:
         Dim ya As Single
 
 
-        f4 = New System.Drawing.Font("ＭＳ ゴシック", 16)
-        p1 = New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 0, 100, 200))
-
-        p2 = New System.Drawing.Pen(System.Drawing.Color.Lime)
-        soubi = Val(Form1.TextBox15.Text) - 3
+        Using f4 As New System.Drawing.Font("ＭＳ ゴシック", 16), p1 As New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 0, 100, 200)), p2 As New System.Drawing.Pen(System.Drawing.Color.Lime)
+            soubi = Val(Form1.TextBox15.Text) - 3
 
 
-        If Me.flg = True Then
-            Exit Sub
-        End If
-
-        gx = e.Graphics
-        If Me.c_flg = "CCCCCC" Then
-            Me.groupe01 = 0
-            Me.groupe02 = 0
-            Me.c_flg = ""
-        End If
-
-        ' Image coordinates are scaled to the control size because the picture is stretched.
-        img_r = Me.pctSource00.Width / Me.pctSource00.Image.Width
-        img_l = Me.pctSource00.Height / Me.pctSource00.Image.Height
-
-        hight = (Form1.corner_y(2) - Form1.corner_y(1)) / Val(Form1.TextBox8.Text)
-
-        wide = (Form1.corner_x(4) - Form1.corner_x(1)) / Val(Form1.TextBox9.Text)
-
-        Select Case paint_flg
-            Case 0
-
-            Case 1
-                ' wide is zeroed, so the 0.15 * wide offsets add nothing. The box spans from
-                ' groupe01's top-left to groupe02's bottom-right.
-                wide = 0
-                g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
-                g_r2 = get_g_rect(groupe02)  '　特別グル−プの終点
-
-                h1 = Int(img_l * g_r1.g_y0)
-                w1 = Int(img_r * (g_r1.g_x0 - wide)) - 0.15 * wide
-                w2 = Int(img_r * (g_r2.g_x1 - g_r1.g_x0)) + 0.15 * wide
-
-                h2 = Int(img_l * (g_r2.g_y1 - g_r1.g_y0))
-                p1.Width = 3
-                p1.Color = Drawing.Color.Red
-
-
-                gx.DrawRectangle(p1, w1, h1, w2, h2)
-
+            If Me.flg = True Then
                 Exit Sub
+            End If
 
-            Case 2
-                g1 = Me.l_groupe(Me.groupe01, 1)
+            gx = e.Graphics
+            If Me.c_flg = "CCCCCC" Then
+                Me.groupe01 = 0
+                Me.groupe02 = 0
+                Me.c_flg = ""
+            End If
 
-                g2 = Me.l_groupe(Me.groupe02, 1)
-                ' ix1 is the last row of the column holding g1, so the box covers the rest of that
-                ' column.
-                ix1 = soubi + soubi * Int((g1 - 1) / soubi)
-                g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
+            ' Image coordinates are scaled to the control size because the picture is stretched.
+            img_r = Me.pctSource00.Width / Me.pctSource00.Image.Width
+            img_l = Me.pctSource00.Height / Me.pctSource00.Image.Height
 
-                h1 = Int(img_l * g_r1.g_y0)
-                w1 = Int(img_r * g_r1.g_x0)
-                w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
+            hight = (Form1.corner_y(2) - Form1.corner_y(1)) / Val(Form1.TextBox8.Text)
 
-                h2 = Int(img_l * (ix1 - g1 + 1) * hight)
-                p2.Color = Drawing.Color.Lime
-                p2.Width = 4
+            wide = (Form1.corner_x(4) - Form1.corner_x(1)) / Val(Form1.TextBox9.Text)
 
-                gx.DrawRectangle(p2, w1, h1, w2, h2)
+            Select Case paint_flg
+                Case 0
 
-                Exit Sub
-            Case 3
-                g1 = Me.l_groupe(Me.groupe01, 1)
+                Case 1
+                    ' wide is zeroed, so the 0.15 * wide offsets add nothing. The box spans from
+                    ' groupe01's top-left to groupe02's bottom-right.
+                    wide = 0
+                    g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
+                    g_r2 = get_g_rect(groupe02)  '　特別グル−プの終点
 
-                g2 = Me.l_groupe(Me.groupe02, 2)
+                    h1 = Int(img_l * g_r1.g_y0)
+                    w1 = Int(img_r * (g_r1.g_x0 - wide)) - 0.15 * wide
+                    w2 = Int(img_r * (g_r2.g_x1 - g_r1.g_x0)) + 0.15 * wide
 
-                ' Case 3 draws only when groupe02 ends in the column right after groupe01's
-                ' column.
-                If g1 > g2 Then
+                    h2 = Int(img_l * (g_r2.g_y1 - g_r1.g_y0))
+                    p1.Width = 3
+                    p1.Color = Drawing.Color.Red
+
+
+                    gx.DrawRectangle(p1, w1, h1, w2, h2)
 
                     Exit Sub
-                End If
-                ix1 = soubi + soubi * Int((g1 - 1) / soubi)
-                ix2 = soubi * Int((g2 - 1) / soubi)
 
-                If ix1 <> ix2 Then
+                Case 2
+                    g1 = Me.l_groupe(Me.groupe01, 1)
+
+                    g2 = Me.l_groupe(Me.groupe02, 1)
+                    ' ix1 is the last row of the column holding g1, so the box covers the rest of that
+                    ' column.
+                    ix1 = soubi + soubi * Int((g1 - 1) / soubi)
+                    g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
+
+                    h1 = Int(img_l * g_r1.g_y0)
+                    w1 = Int(img_r * g_r1.g_x0)
+                    w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
+
+                    h2 = Int(img_l * (ix1 - g1 + 1) * hight)
+                    p2.Color = Drawing.Color.Lime
+                    p2.Width = 4
+
+                    gx.DrawRectangle(p2, w1, h1, w2, h2)
+
                     Exit Sub
-                End If
+                Case 3
+                    g1 = Me.l_groupe(Me.groupe01, 1)
 
-                g_r1 = get_g_rect(groupe01)  '　斜め取り消し特別グル−プの始点
-                h1 = Int(img_l * g_r1.g_y0)
-                w1 = Int(img_r * g_r1.g_x0)
-                w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
+                    g2 = Me.l_groupe(Me.groupe02, 2)
 
-                h2 = Int(img_l * (ix1 - g1 + 1) * hight)
+                    ' Case 3 draws only when groupe02 ends in the column right after groupe01's
+                    ' column.
+                    If g1 > g2 Then
 
-
-                p2.Width = 4
-
-                gx.DrawRectangle(p2, w1, h1, w2, h2)
-
-                xc = (w2 + w1)
-                ya = h1 + (h2 / 2)
-                ix2 = ix2 + 1
-                ' Finds the first read row of the second column, up to g2. If there is none, only
-                ' the first box is drawn.
-                For ix = ix2 To g2
-                    aa = Form1.ListBox1.Items.Item(ix - 1)
-                    bb = "1"
-                    If InStr(1, aa, bb, CompareMethod.Text) > 0 Then
-                        Exit For
-
+                        Exit Sub
                     End If
-                Next ix
+                    ix1 = soubi + soubi * Int((g1 - 1) / soubi)
+                    ix2 = soubi * Int((g2 - 1) / soubi)
 
-                If ix > g2 Then
-                    Exit Sub
-                End If
+                    If ix1 <> ix2 Then
+                        Exit Sub
+                    End If
 
-                g_r2 = get_g_rect(groupe02)  '　斜め取り消し線位置設定
-                h1 = Int(img_l * (g_r2.g_y0 + (0 - g2 + ix) * hight))
-                w1 = Int(img_r * g_r2.g_x0)
-                w2 = Int(img_r * (g_r2.g_x1 - g_r2.g_x0))
-                h2 = Int(img_l * ((g2 - ix) + 1) * hight)
+                    g_r1 = get_g_rect(groupe01)  '　斜め取り消し特別グル−プの始点
+                    h1 = Int(img_l * g_r1.g_y0)
+                    w1 = Int(img_r * g_r1.g_x0)
+                    w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
 
-                p2.Width = 4
-                p2.Color = Drawing.Color.Lime
-                gx.DrawRectangle(p2, w1, h1, w2, h2)
-                h1 = h1 + h2 / 2
-                gx.DrawLine(p2, w1, h1, xc, ya)
+                    h2 = Int(img_l * (ix1 - g1 + 1) * hight)
 
-        End Select
+
+                    p2.Width = 4
+
+                    gx.DrawRectangle(p2, w1, h1, w2, h2)
+
+                    xc = (w2 + w1)
+                    ya = h1 + (h2 / 2)
+                    ix2 = ix2 + 1
+                    ' Finds the first read row of the second column, up to g2. If there is none, only
+                    ' the first box is drawn.
+                    For ix = ix2 To g2
+                        aa = Form1.ListBox1.Items.Item(ix - 1)
+                        bb = "1"
+                        If InStr(1, aa, bb, CompareMethod.Text) > 0 Then
+                            Exit For
+
+                        End If
+                    Next ix
+
+                    If ix > g2 Then
+                        Exit Sub
+                    End If
+
+                    g_r2 = get_g_rect(groupe02)  '　斜め取り消し線位置設定
+                    h1 = Int(img_l * (g_r2.g_y0 + (0 - g2 + ix) * hight))
+                    w1 = Int(img_r * g_r2.g_x0)
+                    w2 = Int(img_r * (g_r2.g_x1 - g_r2.g_x0))
+                    h2 = Int(img_l * ((g2 - ix) + 1) * hight)
+
+                    p2.Width = 4
+                    p2.Color = Drawing.Color.Lime
+                    gx.DrawRectangle(p2, w1, h1, w2, h2)
+                    h1 = h1 + h2 / 2
+                    gx.DrawLine(p2, w1, h1, xc, ya)
+
+            End Select
+        End Using
 
     End Sub
 
