@@ -1052,8 +1052,8 @@ okok:
                 If Val(dd) = 0 Then
                     If gx1 + gx1 * Int((Me.l_groupe(Me.groupe_handle1, 1) - 1) / gx1) <> gx1 + gx1 * Int((Me.l_groupe(Me.groupe_handle2, 2) - 1) / gx1) Then
                         g2 = gx1 + gx1 * Int((ll - 1) / gx1)
-                        For ix = ll To ix
-                            dd = Form1.ListBox1.Items.Item(ll - 1)
+                        For ix = ll To g2
+                            dd = Form1.ListBox1.Items.Item(ix - 1)
                             If Val(dd) > 0 Then
                                 d = MsgBox("配点箇所から除外(消去)されています。" & Chr(13) & Chr(10) & "設定を元に戻し、配点できるようにしますか?　戻すなら「はい」をクリックしてください。", MsgBoxStyle.YesNo)
                                 If d = MsgBoxResult.Yes Then
