@@ -57,4 +57,16 @@ Public Class ViewerTests
         Forms.Form2.Close()
         Directory.Delete(Path.GetDirectoryName(files(0)), True)
     End Sub
+
+    <Test>
+    Public Sub GivesTheMainWindowBackWhenNoPickedFileIsAnImage()
+        Dim f = StartTrial()
+        Dim text = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
+        File.WriteAllText(text, "not an image")
+        ExpectFiles(f.dlgOpen, text)
+        ExpectMessage("指定されたファイルはすべて表示できません。")
+        Run(Sub() Click(f.LinkLabel17))
+        Assert.That({Forms.Form2.Visible, f.Enabled}, Iz.EqualTo({False, True}))
+        File.Delete(text)
+    End Sub
 End Class

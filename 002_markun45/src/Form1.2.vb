@@ -68,9 +68,10 @@ l1:
         End If
         aa = 0
         Form2.ListBox1.Items.Clear()
+        Me.Enabled = True
         MsgBox("指定されたファイルはすべて表示できません。", , "エラー")
-        ' Resume also ends the handler here. The list is now empty, so l3 jumps on to l4 and Form2
-        ' is not shown.
+        ' Resume also ends the handler here. The list is now empty, so l3 jumps on to l4, Form2 is
+        ' not shown and this form stays enabled.
         Resume l3
 l3:
         On Error GoTo 0
