@@ -102,4 +102,17 @@ Public Class ScoringTests
         Assert.That(lines.Skip(1).Select(Function(l) l.Split(","c)(9)), Iz.EqualTo(sheets.Take(10)))
         Directory.Delete(Path.GetDirectoryName(sheets(0)), True)
     End Sub
+
+    <Test>
+    Public Sub StopsWithAMessageAndGivesTheWindowBackWhenALaterSheetIsNoImage()
+        Dim f = KeyWithPoints()
+        Dim junk = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
+        File.WriteAllText(junk, "not an image")
+        ExpectFiles(f.dlgOpen, Data("right6.png"), junk)
+        ExpectMessage("でエラーです(中断します）")
+        Run(Sub() Click(f.LinkLabel15))
+        Assert.That(File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default), Iz.EqualTo(ScoreLines().Take(2)))
+        Assert.That({f.Enabled, f.Cursor Is Cursors.Default}, Iz.EqualTo({True, True}))
+        File.Delete(junk)
+    End Sub
 End Class

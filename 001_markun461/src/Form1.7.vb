@@ -47,8 +47,8 @@ Partial Friend Class Form1
         Dim sw As Double
         Dim moji_x, moji_y As Single
 
-        ' This handler covers only the code up to the On Error GoTo 0 further down. ver_id records
-        ' the last step reached so the message can name it.
+        ' This handler covers every sheet of the run. ver_id records the last step reached so the
+        ' message can name it.
         On Error GoTo ERR_
 
         ver_id = 0
@@ -456,9 +456,7 @@ Partial Friend Class Form1
             tokuten = 0
             manten = 0
             temp = 0
-            ' From here on, errors are no longer sent to ERR_, for this sheet and for every later
-            ' sheet in the run. They go to the caller.
-            On Error GoTo 0
+            On Error GoTo ERR_
             For k = 1 To groupe_count
                 ver_id = 20000 + k
                 bai = 1
@@ -800,6 +798,7 @@ Label_end:
             MsgBox(msg_str, , "採点終了")
         End If
 Label_end2:
+        Me.Cursor = Cursors.Default
         Me.Text = tit
         disp_seikai_set(False)
         Me.Enabled = True

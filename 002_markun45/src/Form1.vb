@@ -551,8 +551,7 @@ Partial Class Form1
                 hhh = 0
                 kaito_fname = 0
 
-                ' From here on, errors in this procedure no longer jump to EEON.
-                On Error GoTo 0
+                On Error GoTo EEON
 
                 For jj = 1 To groupe_count
                     ERROOO = 20000 + jj
@@ -940,6 +939,7 @@ Partial Class Form1
             MsgBox(answer, MsgBoxStyle.OkOnly, "採点終了")
         End If
 終了の合図:
+        Me.Cursor = Cursors.Default
         Me.Text = tit
         disp_seikai_set(False)
         Me.Enabled = True
@@ -971,8 +971,8 @@ EEON:
         End If
 
         On Error GoTo 0
-        ' Resuming at the label restores the form, fonts and radio buttons even after an
-        ' error.
+        ' Resuming at the label restores the form, cursor, fonts and radio buttons even after
+        ' an error.
         Resume 終了の合図
     End Sub
 
