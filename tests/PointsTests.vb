@@ -11,7 +11,7 @@ Public Class PointsTests
     End Function
 
     ''' <summary>Drags with the left button from question q1 to q2 on Form6's image; answer fills in Dialog1.</summary>
-    Private Shared Sub Drag(q1 As Integer, q2 As Integer, answer As Action(Of Dialog1))
+    Friend Shared Sub Drag(q1 As Integer, q2 As Integer, answer As Action(Of Dialog1))
         Dim p = Forms.Form6.pctSource00, a = RowAt(q1), b = RowAt(q2)
         ExpectDialog(answer)
         Run(Sub()

@@ -75,9 +75,21 @@ Public Class ScoringTests
 
     <Test>
     Public Sub APointsChangeAddsNewHeaderRowsBeforeTheNextScores()
-        Dim f = KeyWithPoints()
+        Dim f = StartTrial()
+        ReadKey("key6.png", Function(d) d.OK_Button)
+        Forms.Form6.TextBox1.Text = "2"
+        Forms.Form6.Button4.PerformClick()
+        PointsTests.Drag(1, 2, Sub(d)
+                                   d.RadioButton3.Checked = True
+                                   d.TextBox2.Text = "2"
+                                   d.OK_Button.PerformClick()
+                               End Sub)
+        Forms.Form6.Button1.PerformClick()
+        Assert.That(f.groupe_count, Iz.EqualTo(5), "questions 1 and 2 one group")
         Score(f.LinkLabel15, Data("right6.png"))
+        ' Six groups after the change: the grids get a column more for the file name and score.
         Click(f.LinkLabel13)
+        Forms.Form6.Button2.PerformClick()
         Forms.Form6.TextBox1.Text = "3"
         Forms.Form6.Button4.PerformClick()
         ExpectMessage("配点変更されたので")

@@ -692,7 +692,7 @@ Partial Friend Class Form1
             ' After a weight change, a row of "/" separators is added, then new number and weight
             ' header rows. This keeps earlier results apart.
             If groupe_cng Then
-                If su < groupe_count + 3 Then
+                If su < groupe_count + 5 Then
                     set_columns(Form5.DataGridView1, groupe_count + 5)
                     set_columns(Form5.DataGridView2, groupe_count + 5)
                 End If

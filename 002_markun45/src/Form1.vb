@@ -810,7 +810,7 @@ Partial Class Form1
                 ' After a point change, a "/" separator row, a header row and the new points
                 ' row are appended before further results.
                 If groupe_cng = True Then
-                    If kk < groupe_count + 3 Then
+                    If kk < groupe_count + 5 Then
                         Form5.DataGridView1.ColumnCount = groupe_count + 5
                         Form5.DataGridView2.ColumnCount = groupe_count + 5
                     End If
@@ -851,8 +851,8 @@ Partial Class Form1
                         bepyo_kaito(j + 1) = answer
                     Next j
 
-                    bepyo_kaito(groupe_count + 1) = ""
-                    bepyo_kaito(groupe_count + 2) = ""
+                    bepyo_kaito(groupe_count + 3) = ""
+                    bepyo_kaito(groupe_count + 4) = ""
 
                     Form5.DataGridView1.Rows.Add(bepyo_kaito)
                     Form5.DataGridView2.Rows.Add(bepyo_kaito)
