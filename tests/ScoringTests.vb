@@ -116,6 +116,25 @@ Public Class ScoringTests
     End Sub
 
     <Test>
+    Public Sub MakesOnePointGroupsOfAKeyFileWithoutPointsUpToItsTerminatorRow()
+        Dim f = StartTrial()
+        ReadKey("key6.png", Function(d) d.OK_Button)
+        Forms.Form6.Button5.PerformClick()
+        ' The key file ends its rows at "終端"; the row after it holds a mark all the same.
+        Dim rows = f.ListBox1.Items.Cast(Of String).ToArray()
+        rows(6) = "終端" : rows(7) = "10000"
+        Dim key = Path.Combine(ResultFolder(), "key6.mrkn"), type = f.ComboBox3.SelectedIndex
+        File.WriteAllLines(key, {CStr(Field(f, "id_keta")), "1", CStr(f.border_x(1, 1)), CStr(f.border_x(1, 2)), CStr(rows.Length)}.Concat(rows).Concat({"0", "hsv", "255", "255", "255"}))
+        f = StartTrial()
+        f.ComboBox3.SelectedIndex = type
+        ExpectFiles(f.dlgOpen, key)
+        Run(Sub() Click(f.LinkLabel3))
+        Forms.Form6.Button5.PerformClick()
+        Score(f.LinkLabel10, Data("right6.png"))
+        Assert.That(File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default)(0), Iz.EqualTo(" ,配点→, 1, 1, 1, 1, 1, 1,"))
+    End Sub
+
+    <Test>
     Public Sub StopsWithAMessageAndGivesTheWindowBackWhenALaterSheetIsNoImage()
         Dim f = KeyWithPoints()
         Dim junk = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")

@@ -135,10 +135,10 @@ Partial Friend Class Form1
             For i = 1 To ListBox1.Items.Count
                 test_file = ListBox1.Items.Item(i - 1)
                 test_file = RTrim(LTrim(test_file))
+                If test_file = "終端" Then
+                    Exit For
+                End If
                 If InStr(test_file, "1", CompareMethod.Binary) > 0 Then
-                    If test_file = "終端" Then
-                        Exit For
-                    End If
                     groupe_count = groupe_count + 1
                     ' The grid and weight tables hold at most 300 groups. Past that the
                     ' application ends outright, not just this procedure.

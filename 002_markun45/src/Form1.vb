@@ -139,8 +139,8 @@ Partial Class Form1
             For mm = 1 To ListBox1.Items.Count
                 moji = ListBox1.Items(mm - 1)
                 moji = RTrim(LTrim(moji))
+                If moji = "終端" Then Exit For
                 If InStr(moji, "1") > 0 Then
-                    If moji = "終端" Then Exit For
                     groupe_count = groupe_count + 1
                     If groupe_count > 300 Then
                         MsgBox("採点対象行が大きすぎます、続行不可能です。")
