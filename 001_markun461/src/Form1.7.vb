@@ -81,7 +81,7 @@ Partial Friend Class Form1
         ' Dir returns the bare file name when the file exists. "N_" is prepended until the name is
         ' free, so an earlier result file is never appended to.
         Do
-            If Strings.Right(RTrim(LTrim(Form3.TextBox2.Text)), 1) = "\" Then
+            If Strings.Right(RTrim(LTrim(Form3.Label1.Text)), 1) = "\" Then
                 truecsvfile1 = Form3.Label1.Text + hyouka_csv_file
             Else
                 truecsvfile1 = Form3.Label1.Text + "\" + hyouka_csv_file
@@ -579,14 +579,14 @@ Partial Friend Class Form1
 
 
             FileClose(1)
-            FileOpen(1, truecsvfile1, OpenMode.Append)
             out_dir = Form3.Label1.Text   'ファイル名を含まないパス
             If Dir(out_dir, FileAttribute.Directory) = "" Then
                 MkDir(out_dir)
             End If
-            ' The weight header is written only with the first sheet. The file name was made
-            ' unique at the start, so each result file gets one header.
-            If i = 0 Then
+            FileOpen(1, truecsvfile1, OpenMode.Append)
+            ' The weight header is written only while the file is still empty. The file name was
+            ' made unique at the start, so each result file gets one header.
+            If LOF(1) = 0 Then
                 Print(1, " ,配点→,")
                 For l = 1 To groupe_count
                     Print(1, Str(groupe(l, 3)) & ",")

@@ -36,7 +36,7 @@ Partial Class Form1
         Dim kaito_fname As Integer
         Dim bepyo_kaito(333) As String
         Dim naname(3), settigi(3) As Double
-        Dim MM1, yy, ny, j As Integer
+        Dim MM1, yy, ny, j, noy_len As Integer
         Dim naname2 As Double
         Dim start_x, start_y As Single
         gara_r = New Pen(Color.Blue)
@@ -190,7 +190,6 @@ Partial Class Form1
             Dim frame As New Imaging.FrameDimension(rimage.FrameDimensionsList(0))
             Dim frameCount As Integer = rimage.GetFrameCount(frame)
             all_count = all_count + frameCount
-            Dim noy_len As Integer = 0
             pctSource.SizeMode = PictureBoxSizeMode.StretchImage
             pctSource.Hide()
             '
@@ -360,7 +359,7 @@ Partial Class Form1
                             End If
                             If Len(whole_answer) < 20 Then
                                 If Len(whole_answer) = 0 Then
-                                    whole_answer = "1234567890ABCDEFGHIJK"
+                                    whole_answer = "123456789ABCDEFGHIJK"
                                 Else
                                     whole_answer = whole_answer + "                   "
                                     whole_answer = whole_answer.Substring(0, 20)
@@ -698,17 +697,17 @@ Partial Class Form1
                 ' File number 1 is closed first because FileOpen raises an error on a number
                 ' that is already open.
                 FileClose(1)
-                FileOpen(1, err_log, OpenMode.Append)
 
                 Dim texx As String
                 texx = TextBox10.Text
                 If Dir(texx, vbDirectory) = "" Then
                     MkDir(texx)
                 End If
+                FileOpen(1, err_log, OpenMode.Append)
 
-                ' The points header row is written only before the very first page of the
-                ' first file.
-                If ipic + noy_len = 0 Then
+                ' noy_len counts the pages written so far in this run, over all files. The points
+                ' header row is written only before the first of them.
+                If noy_len = 0 Then
                     Print(1, " ,配点→,")
                     For j = 1 To groupe_count
                         Print(1, Str(groupe(j, 3)) + ",")
@@ -716,7 +715,7 @@ Partial Class Form1
                     Print(1, vbCrLf)
                 End If
 
-                Print(1, Str(ipic + noy_len + 1) + ",")
+                Print(1, Str(noy_len + 1) + ",")
                 '
                 For j = 1 To groupe_count + 3
                     Print(1, kaito_sc(j) + ",")
@@ -916,7 +915,7 @@ Partial Class Form1
                     pctSource.Image.Save(jpg_fname, System.Drawing.Imaging.ImageFormat.Jpeg)
 
                 End If
-                noy_len = noy_len + frameCount
+                noy_len = noy_len + 1
             Next frcntr
         Next ipic
         Label28.Visible = True
