@@ -34,6 +34,7 @@ Partial Friend Class Form1
         Dim str_angle As Integer
         Dim blue_pen As New Pen(Color.Blue)
         Dim g As Graphics
+        Dim org_img As Image
         Dim myFont As New Font("ＭＳ ゴシック", 75)
         Dim mojiFont As New Font("ＭＳ ゴシック", 50)
         Dim seikaiFont As New Font("ＭＳ ゴシック", 50)
@@ -187,7 +188,8 @@ Partial Friend Class Form1
 
             str_file = dlgOpen.FileNames(i)
             Me.Text = tit + "          ★★★答案画像ファイル[" + str_file + "]処理中（他のプログラムを操作しないでください。)★★★" + "　　　　　　　　　　　　　　　　　　　　　　　　　　　　　"
-            pctSource.Image = Bitmap.FromFile(str_file)
+            org_img = Bitmap.FromFile(str_file)
+            pctSource.Image = org_img
             index_to_bmp()
             filesize(str_file)
             ProgressBar1.Value = 0
@@ -274,7 +276,11 @@ Partial Friend Class Form1
             myFont = New Font("ＭＳ ゴシック", moji_size, FontStyle.Bold)
 
             seikai = ""
+            ' The bitmap shown so far (the one bmp was measured on) is replaced by its copy.
+            g.Dispose()
             bmp = New Bitmap(Me.pctSource.Image)
+            pctSource.Image.Dispose()
+            pctSource.Image = bmp
             flg = True
             g = Graphics.FromImage(bmp)
             ' kekka_su counts the sheets graded so far. It sets the grid RowCount.
@@ -777,6 +783,8 @@ Partial Friend Class Form1
                 pctSource.Image.Save(truecsvfile3, ImageFormat.Jpeg)
             End If
 Label_end:
+            g.Dispose()
+            org_img.Dispose()
         Next
         Label28.Visible = True
         Me.Cursor = Cursors.Default

@@ -210,6 +210,7 @@ Partial Class Form1
                 bmp = New Bitmap(pctSource.Image)
                 flg = True
                 '
+                G1.Dispose()
                 ' 使用するイメージが保持されるGraphicsオブジェクトを作成する
                 G1 = Graphics.FromImage(bmp)
 
@@ -310,7 +311,11 @@ Partial Class Form1
                 answer = ""
 
 
+                ' The bitmap shown so far (the one bmp was measured on) is replaced by its copy.
+                G1.Dispose()
                 bmp = New Bitmap(pctSource.Image)
+                pctSource.Image.Dispose()
+                pctSource.Image = bmp
                 flg = True
                 '
                 ' 使用するイメージが保持されるGraphicsオブジェクトを作成する
@@ -917,6 +922,8 @@ Partial Class Form1
                 End If
                 noy_len = noy_len + 1
             Next frcntr
+            ' A page that get_angle could not measure may still be shown from the file.
+            If pctSource.Image IsNot rimage Then rimage.Dispose()
         Next ipic
         Label28.Visible = True
         Me.Cursor = Cursors.Default
