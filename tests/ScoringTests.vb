@@ -75,9 +75,21 @@ Public Class ScoringTests
 
     <Test>
     Public Sub APointsChangeAddsNewHeaderRowsBeforeTheNextScores()
-        Dim f = KeyWithPoints()
+        Dim f = StartTrial()
+        ReadKey("key6.png", Function(d) d.OK_Button)
+        Forms.Form6.TextBox1.Text = "2"
+        Forms.Form6.Button4.PerformClick()
+        PointsTests.Drag(1, 2, Sub(d)
+                                   d.RadioButton3.Checked = True
+                                   d.TextBox2.Text = "2"
+                                   d.OK_Button.PerformClick()
+                               End Sub)
+        Forms.Form6.Button1.PerformClick()
+        Assert.That(f.groupe_count, Iz.EqualTo(5), "questions 1 and 2 one group")
         Score(f.LinkLabel15, Data("right6.png"))
+        ' Six groups after the change: the grids get a column more for the file name and score.
         Click(f.LinkLabel13)
+        Forms.Form6.Button2.PerformClick()
         Forms.Form6.TextBox1.Text = "3"
         Forms.Form6.Button4.PerformClick()
         ExpectMessage("配点変更されたので")
@@ -101,5 +113,37 @@ Public Class ScoringTests
         Dim lines = File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default)
         Assert.That(lines.Skip(1).Select(Function(l) l.Split(","c)(9)), Iz.EqualTo(sheets.Take(10)))
         Directory.Delete(Path.GetDirectoryName(sheets(0)), True)
+    End Sub
+
+    <Test>
+    Public Sub MakesOnePointGroupsOfAKeyFileWithoutPointsUpToItsTerminatorRow()
+        Dim f = StartTrial()
+        ReadKey("key6.png", Function(d) d.OK_Button)
+        Forms.Form6.Button5.PerformClick()
+        ' The key file ends its rows at "終端"; the row after it holds a mark all the same.
+        Dim rows = f.ListBox1.Items.Cast(Of String).ToArray()
+        rows(6) = "終端" : rows(7) = "10000"
+        Dim key = Path.Combine(ResultFolder(), "key6.mrkn"), type = f.ComboBox3.SelectedIndex
+        File.WriteAllLines(key, {CStr(Field(f, "id_keta")), "1", CStr(f.border_x(1, 1)), CStr(f.border_x(1, 2)), CStr(rows.Length)}.Concat(rows).Concat({"0", "hsv", "255", "255", "255"}))
+        f = StartTrial()
+        f.ComboBox3.SelectedIndex = type
+        ExpectFiles(f.dlgOpen, key)
+        Run(Sub() Click(f.LinkLabel3))
+        Forms.Form6.Button5.PerformClick()
+        Score(f.LinkLabel10, Data("right6.png"))
+        Assert.That(File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default)(0), Iz.EqualTo(" ,配点→, 1, 1, 1, 1, 1, 1,"))
+    End Sub
+
+    <Test>
+    Public Sub StopsWithAMessageAndGivesTheWindowBackWhenALaterSheetIsNoImage()
+        Dim f = KeyWithPoints()
+        Dim junk = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
+        File.WriteAllText(junk, "not an image")
+        ExpectFiles(f.dlgOpen, Data("right6.png"), junk)
+        ExpectMessage("でエラーです(中断します）")
+        Run(Sub() Click(f.LinkLabel15))
+        Assert.That(File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default), Iz.EqualTo(ScoreLines().Take(2)))
+        Assert.That({f.Enabled, f.Cursor Is Cursors.Default}, Iz.EqualTo({True, True}))
+        File.Delete(junk)
     End Sub
 End Class

@@ -34,6 +34,7 @@ Partial Friend Class Form1
         Dim str_angle As Integer
         Dim blue_pen As New Pen(Color.Blue)
         Dim g As Graphics
+        Dim org_img As Image
         Dim myFont As New Font("ＭＳ ゴシック", 75)
         Dim mojiFont As New Font("ＭＳ ゴシック", 50)
         Dim seikaiFont As New Font("ＭＳ ゴシック", 50)
@@ -47,8 +48,8 @@ Partial Friend Class Form1
         Dim sw As Double
         Dim moji_x, moji_y As Single
 
-        ' This handler covers only the code up to the On Error GoTo 0 further down. ver_id records
-        ' the last step reached so the message can name it.
+        ' This handler covers every sheet of the run. ver_id records the last step reached so the
+        ' message can name it.
         On Error GoTo ERR_
 
         ver_id = 0
@@ -81,7 +82,7 @@ Partial Friend Class Form1
         ' Dir returns the bare file name when the file exists. "N_" is prepended until the name is
         ' free, so an earlier result file is never appended to.
         Do
-            If Strings.Right(RTrim(LTrim(Form3.TextBox2.Text)), 1) = "\" Then
+            If Strings.Right(RTrim(LTrim(Form3.Label1.Text)), 1) = "\" Then
                 truecsvfile1 = Form3.Label1.Text + hyouka_csv_file
             Else
                 truecsvfile1 = Form3.Label1.Text + "\" + hyouka_csv_file
@@ -135,10 +136,10 @@ Partial Friend Class Form1
             For i = 1 To ListBox1.Items.Count
                 test_file = ListBox1.Items.Item(i - 1)
                 test_file = RTrim(LTrim(test_file))
+                If test_file = "終端" Then
+                    Exit For
+                End If
                 If InStr(test_file, "1", CompareMethod.Binary) > 0 Then
-                    If test_file = "終端" Then
-                        Exit For
-                    End If
                     groupe_count = groupe_count + 1
                     ' The grid and weight tables hold at most 300 groups. Past that the
                     ' application ends outright, not just this procedure.
@@ -187,7 +188,8 @@ Partial Friend Class Form1
 
             str_file = dlgOpen.FileNames(i)
             Me.Text = tit + "          ★★★答案画像ファイル[" + str_file + "]処理中（他のプログラムを操作しないでください。)★★★" + "　　　　　　　　　　　　　　　　　　　　　　　　　　　　　"
-            pctSource.Image = Bitmap.FromFile(str_file)
+            org_img = Bitmap.FromFile(str_file)
+            pctSource.Image = org_img
             index_to_bmp()
             filesize(str_file)
             ProgressBar1.Value = 0
@@ -274,7 +276,11 @@ Partial Friend Class Form1
             myFont = New Font("ＭＳ ゴシック", moji_size, FontStyle.Bold)
 
             seikai = ""
+            ' The bitmap shown so far (the one bmp was measured on) is replaced by its copy.
+            g.Dispose()
             bmp = New Bitmap(Me.pctSource.Image)
+            pctSource.Image.Dispose()
+            pctSource.Image = bmp
             flg = True
             g = Graphics.FromImage(bmp)
             ' kekka_su counts the sheets graded so far. It sets the grid RowCount.
@@ -456,9 +462,7 @@ Partial Friend Class Form1
             tokuten = 0
             manten = 0
             temp = 0
-            ' From here on, errors are no longer sent to ERR_, for this sheet and for every later
-            ' sheet in the run. They go to the caller.
-            On Error GoTo 0
+            On Error GoTo ERR_
             For k = 1 To groupe_count
                 ver_id = 20000 + k
                 bai = 1
@@ -581,14 +585,14 @@ Partial Friend Class Form1
 
 
             FileClose(1)
-            FileOpen(1, truecsvfile1, OpenMode.Append)
             out_dir = Form3.Label1.Text   'ファイル名を含まないパス
             If Dir(out_dir, FileAttribute.Directory) = "" Then
                 MkDir(out_dir)
             End If
-            ' The weight header is written only with the first sheet. The file name was made
-            ' unique at the start, so each result file gets one header.
-            If i = 0 Then
+            FileOpen(1, truecsvfile1, OpenMode.Append)
+            ' The weight header is written only while the file is still empty. The file name was
+            ' made unique at the start, so each result file gets one header.
+            If LOF(1) = 0 Then
                 Print(1, " ,配点→,")
                 For l = 1 To groupe_count
                     Print(1, Str(groupe(l, 3)) & ",")
@@ -694,7 +698,7 @@ Partial Friend Class Form1
             ' After a weight change, a row of "/" separators is added, then new number and weight
             ' header rows. This keeps earlier results apart.
             If groupe_cng Then
-                If su < groupe_count + 3 Then
+                If su < groupe_count + 5 Then
                     set_columns(Form5.DataGridView1, groupe_count + 5)
                     set_columns(Form5.DataGridView2, groupe_count + 5)
                 End If
@@ -779,6 +783,8 @@ Partial Friend Class Form1
                 pctSource.Image.Save(truecsvfile3, ImageFormat.Jpeg)
             End If
 Label_end:
+            g.Dispose()
+            org_img.Dispose()
         Next
         Label28.Visible = True
         Me.Cursor = Cursors.Default
@@ -800,6 +806,7 @@ Label_end:
             MsgBox(msg_str, , "採点終了")
         End If
 Label_end2:
+        Me.Cursor = Cursors.Default
         Me.Text = tit
         disp_seikai_set(False)
         Me.Enabled = True

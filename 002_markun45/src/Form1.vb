@@ -36,7 +36,7 @@ Partial Class Form1
         Dim kaito_fname As Integer
         Dim bepyo_kaito(333) As String
         Dim naname(3), settigi(3) As Double
-        Dim MM1, yy, ny, j As Integer
+        Dim MM1, yy, ny, j, noy_len As Integer
         Dim naname2 As Double
         Dim start_x, start_y As Single
         gara_r = New Pen(Color.Blue)
@@ -139,8 +139,8 @@ Partial Class Form1
             For mm = 1 To ListBox1.Items.Count
                 moji = ListBox1.Items(mm - 1)
                 moji = RTrim(LTrim(moji))
+                If moji = "終端" Then Exit For
                 If InStr(moji, "1") > 0 Then
-                    If moji = "終端" Then Exit For
                     groupe_count = groupe_count + 1
                     If groupe_count > 300 Then
                         MsgBox("採点対象行が大きすぎます、続行不可能です。")
@@ -190,7 +190,6 @@ Partial Class Form1
             Dim frame As New Imaging.FrameDimension(rimage.FrameDimensionsList(0))
             Dim frameCount As Integer = rimage.GetFrameCount(frame)
             all_count = all_count + frameCount
-            Dim noy_len As Integer = 0
             pctSource.SizeMode = PictureBoxSizeMode.StretchImage
             pctSource.Hide()
             '
@@ -211,6 +210,7 @@ Partial Class Form1
                 bmp = New Bitmap(pctSource.Image)
                 flg = True
                 '
+                G1.Dispose()
                 ' 使用するイメージが保持されるGraphicsオブジェクトを作成する
                 G1 = Graphics.FromImage(bmp)
 
@@ -311,7 +311,11 @@ Partial Class Form1
                 answer = ""
 
 
+                ' The bitmap shown so far (the one bmp was measured on) is replaced by its copy.
+                G1.Dispose()
                 bmp = New Bitmap(pctSource.Image)
+                pctSource.Image.Dispose()
+                pctSource.Image = bmp
                 flg = True
                 '
                 ' 使用するイメージが保持されるGraphicsオブジェクトを作成する
@@ -360,7 +364,7 @@ Partial Class Form1
                             End If
                             If Len(whole_answer) < 20 Then
                                 If Len(whole_answer) = 0 Then
-                                    whole_answer = "1234567890ABCDEFGHIJK"
+                                    whole_answer = "123456789ABCDEFGHIJK"
                                 Else
                                     whole_answer = whole_answer + "                   "
                                     whole_answer = whole_answer.Substring(0, 20)
@@ -551,8 +555,7 @@ Partial Class Form1
                 hhh = 0
                 kaito_fname = 0
 
-                ' From here on, errors in this procedure no longer jump to EEON.
-                On Error GoTo 0
+                On Error GoTo EEON
 
                 For jj = 1 To groupe_count
                     ERROOO = 20000 + jj
@@ -699,17 +702,17 @@ Partial Class Form1
                 ' File number 1 is closed first because FileOpen raises an error on a number
                 ' that is already open.
                 FileClose(1)
-                FileOpen(1, err_log, OpenMode.Append)
 
                 Dim texx As String
                 texx = TextBox10.Text
                 If Dir(texx, vbDirectory) = "" Then
                     MkDir(texx)
                 End If
+                FileOpen(1, err_log, OpenMode.Append)
 
-                ' The points header row is written only before the very first page of the
-                ' first file.
-                If ipic + noy_len = 0 Then
+                ' noy_len counts the pages written so far in this run, over all files. The points
+                ' header row is written only before the first of them.
+                If noy_len = 0 Then
                     Print(1, " ,配点→,")
                     For j = 1 To groupe_count
                         Print(1, Str(groupe(j, 3)) + ",")
@@ -717,7 +720,7 @@ Partial Class Form1
                     Print(1, vbCrLf)
                 End If
 
-                Print(1, Str(ipic + noy_len + 1) + ",")
+                Print(1, Str(noy_len + 1) + ",")
                 '
                 For j = 1 To groupe_count + 3
                     Print(1, kaito_sc(j) + ",")
@@ -811,7 +814,7 @@ Partial Class Form1
                 ' After a point change, a "/" separator row, a header row and the new points
                 ' row are appended before further results.
                 If groupe_cng = True Then
-                    If kk < groupe_count + 3 Then
+                    If kk < groupe_count + 5 Then
                         Form5.DataGridView1.ColumnCount = groupe_count + 5
                         Form5.DataGridView2.ColumnCount = groupe_count + 5
                     End If
@@ -852,8 +855,8 @@ Partial Class Form1
                         bepyo_kaito(j + 1) = answer
                     Next j
 
-                    bepyo_kaito(groupe_count + 1) = ""
-                    bepyo_kaito(groupe_count + 2) = ""
+                    bepyo_kaito(groupe_count + 3) = ""
+                    bepyo_kaito(groupe_count + 4) = ""
 
                     Form5.DataGridView1.Rows.Add(bepyo_kaito)
                     Form5.DataGridView2.Rows.Add(bepyo_kaito)
@@ -917,8 +920,10 @@ Partial Class Form1
                     pctSource.Image.Save(jpg_fname, System.Drawing.Imaging.ImageFormat.Jpeg)
 
                 End If
-                noy_len = noy_len + frameCount
+                noy_len = noy_len + 1
             Next frcntr
+            ' A page that get_angle could not measure may still be shown from the file.
+            If pctSource.Image IsNot rimage Then rimage.Dispose()
         Next ipic
         Label28.Visible = True
         Me.Cursor = Cursors.Default
@@ -940,6 +945,7 @@ Partial Class Form1
             MsgBox(answer, MsgBoxStyle.OkOnly, "採点終了")
         End If
 終了の合図:
+        Me.Cursor = Cursors.Default
         Me.Text = tit
         disp_seikai_set(False)
         Me.Enabled = True
@@ -971,8 +977,8 @@ EEON:
         End If
 
         On Error GoTo 0
-        ' Resuming at the label restores the form, fonts and radio buttons even after an
-        ' error.
+        ' Resuming at the label restores the form, cursor, fonts and radio buttons even after
+        ' an error.
         Resume 終了の合図
     End Sub
 
