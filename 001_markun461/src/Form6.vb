@@ -1363,132 +1363,132 @@ step_2:
 
 
         Using f4 As New System.Drawing.Font("ＭＳ ゴシック", 16), p1 As New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 0, 100, 200)), p2 As New System.Drawing.Pen(System.Drawing.Color.Lime)
-            soubi = Val(Form1.TextBox15.Text) - 3
+        soubi = Val(Form1.TextBox15.Text) - 3
 
 
-            If Me.flg = True Then
+        If Me.flg = True Then
+            Exit Sub
+        End If
+
+        gx = e.Graphics
+        If Me.c_flg = "CCCCCC" Then
+            Me.groupe01 = 0
+            Me.groupe02 = 0
+            Me.c_flg = ""
+        End If
+
+        ' Image coordinates are scaled to the control size because the picture is stretched.
+        img_r = Me.pctSource00.Width / Me.pctSource00.Image.Width
+        img_l = Me.pctSource00.Height / Me.pctSource00.Image.Height
+
+        hight = (Form1.corner_y(2) - Form1.corner_y(1)) / Val(Form1.TextBox8.Text)
+
+        wide = (Form1.corner_x(4) - Form1.corner_x(1)) / Val(Form1.TextBox9.Text)
+
+        Select Case paint_flg
+            Case 0
+
+            Case 1
+                ' wide is zeroed, so the 0.15 * wide offsets add nothing. The box spans from
+                ' groupe01's top-left to groupe02's bottom-right.
+                wide = 0
+                g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
+                g_r2 = get_g_rect(groupe02)  '　特別グル−プの終点
+
+                h1 = Int(img_l * g_r1.g_y0)
+                w1 = Int(img_r * (g_r1.g_x0 - wide)) - 0.15 * wide
+                w2 = Int(img_r * (g_r2.g_x1 - g_r1.g_x0)) + 0.15 * wide
+
+                h2 = Int(img_l * (g_r2.g_y1 - g_r1.g_y0))
+                p1.Width = 3
+                p1.Color = Drawing.Color.Red
+
+
+                gx.DrawRectangle(p1, w1, h1, w2, h2)
+
                 Exit Sub
-            End If
 
-            gx = e.Graphics
-            If Me.c_flg = "CCCCCC" Then
-                Me.groupe01 = 0
-                Me.groupe02 = 0
-                Me.c_flg = ""
-            End If
+            Case 2
+                g1 = Me.l_groupe(Me.groupe01, 1)
 
-            ' Image coordinates are scaled to the control size because the picture is stretched.
-            img_r = Me.pctSource00.Width / Me.pctSource00.Image.Width
-            img_l = Me.pctSource00.Height / Me.pctSource00.Image.Height
+                g2 = Me.l_groupe(Me.groupe02, 1)
+                ' ix1 is the last row of the column holding g1, so the box covers the rest of that
+                ' column.
+                ix1 = soubi + soubi * Int((g1 - 1) / soubi)
+                g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
 
-            hight = (Form1.corner_y(2) - Form1.corner_y(1)) / Val(Form1.TextBox8.Text)
+                h1 = Int(img_l * g_r1.g_y0)
+                w1 = Int(img_r * g_r1.g_x0)
+                w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
 
-            wide = (Form1.corner_x(4) - Form1.corner_x(1)) / Val(Form1.TextBox9.Text)
+                h2 = Int(img_l * (ix1 - g1 + 1) * hight)
+                p2.Color = Drawing.Color.Lime
+                p2.Width = 4
 
-            Select Case paint_flg
-                Case 0
+                gx.DrawRectangle(p2, w1, h1, w2, h2)
 
-                Case 1
-                    ' wide is zeroed, so the 0.15 * wide offsets add nothing. The box spans from
-                    ' groupe01's top-left to groupe02's bottom-right.
-                    wide = 0
-                    g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
-                    g_r2 = get_g_rect(groupe02)  '　特別グル−プの終点
+                Exit Sub
+            Case 3
+                g1 = Me.l_groupe(Me.groupe01, 1)
 
-                    h1 = Int(img_l * g_r1.g_y0)
-                    w1 = Int(img_r * (g_r1.g_x0 - wide)) - 0.15 * wide
-                    w2 = Int(img_r * (g_r2.g_x1 - g_r1.g_x0)) + 0.15 * wide
+                g2 = Me.l_groupe(Me.groupe02, 2)
 
-                    h2 = Int(img_l * (g_r2.g_y1 - g_r1.g_y0))
-                    p1.Width = 3
-                    p1.Color = Drawing.Color.Red
-
-
-                    gx.DrawRectangle(p1, w1, h1, w2, h2)
+                ' Case 3 draws only when groupe02 ends in the column right after groupe01's
+                ' column.
+                If g1 > g2 Then
 
                     Exit Sub
+                End If
+                ix1 = soubi + soubi * Int((g1 - 1) / soubi)
+                ix2 = soubi * Int((g2 - 1) / soubi)
 
-                Case 2
-                    g1 = Me.l_groupe(Me.groupe01, 1)
-
-                    g2 = Me.l_groupe(Me.groupe02, 1)
-                    ' ix1 is the last row of the column holding g1, so the box covers the rest of that
-                    ' column.
-                    ix1 = soubi + soubi * Int((g1 - 1) / soubi)
-                    g_r1 = get_g_rect(groupe01)  '　特別グル−プの始点
-
-                    h1 = Int(img_l * g_r1.g_y0)
-                    w1 = Int(img_r * g_r1.g_x0)
-                    w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
-
-                    h2 = Int(img_l * (ix1 - g1 + 1) * hight)
-                    p2.Color = Drawing.Color.Lime
-                    p2.Width = 4
-
-                    gx.DrawRectangle(p2, w1, h1, w2, h2)
-
+                If ix1 <> ix2 Then
                     Exit Sub
-                Case 3
-                    g1 = Me.l_groupe(Me.groupe01, 1)
+                End If
 
-                    g2 = Me.l_groupe(Me.groupe02, 2)
+                g_r1 = get_g_rect(groupe01)  '　斜め取り消し特別グル−プの始点
+                h1 = Int(img_l * g_r1.g_y0)
+                w1 = Int(img_r * g_r1.g_x0)
+                w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
 
-                    ' Case 3 draws only when groupe02 ends in the column right after groupe01's
-                    ' column.
-                    If g1 > g2 Then
+                h2 = Int(img_l * (ix1 - g1 + 1) * hight)
 
-                        Exit Sub
+
+                p2.Width = 4
+
+                gx.DrawRectangle(p2, w1, h1, w2, h2)
+
+                xc = (w2 + w1)
+                ya = h1 + (h2 / 2)
+                ix2 = ix2 + 1
+                ' Finds the first read row of the second column, up to g2. If there is none, only
+                ' the first box is drawn.
+                For ix = ix2 To g2
+                    aa = Form1.ListBox1.Items.Item(ix - 1)
+                    bb = "1"
+                    If InStr(1, aa, bb, CompareMethod.Text) > 0 Then
+                        Exit For
+
                     End If
-                    ix1 = soubi + soubi * Int((g1 - 1) / soubi)
-                    ix2 = soubi * Int((g2 - 1) / soubi)
+                Next ix
 
-                    If ix1 <> ix2 Then
-                        Exit Sub
-                    End If
+                If ix > g2 Then
+                    Exit Sub
+                End If
 
-                    g_r1 = get_g_rect(groupe01)  '　斜め取り消し特別グル−プの始点
-                    h1 = Int(img_l * g_r1.g_y0)
-                    w1 = Int(img_r * g_r1.g_x0)
-                    w2 = Int(img_r * (g_r1.g_x1 - g_r1.g_x0))
+                g_r2 = get_g_rect(groupe02)  '　斜め取り消し線位置設定
+                h1 = Int(img_l * (g_r2.g_y0 + (0 - g2 + ix) * hight))
+                w1 = Int(img_r * g_r2.g_x0)
+                w2 = Int(img_r * (g_r2.g_x1 - g_r2.g_x0))
+                h2 = Int(img_l * ((g2 - ix) + 1) * hight)
 
-                    h2 = Int(img_l * (ix1 - g1 + 1) * hight)
+                p2.Width = 4
+                p2.Color = Drawing.Color.Lime
+                gx.DrawRectangle(p2, w1, h1, w2, h2)
+                h1 = h1 + h2 / 2
+                gx.DrawLine(p2, w1, h1, xc, ya)
 
-
-                    p2.Width = 4
-
-                    gx.DrawRectangle(p2, w1, h1, w2, h2)
-
-                    xc = (w2 + w1)
-                    ya = h1 + (h2 / 2)
-                    ix2 = ix2 + 1
-                    ' Finds the first read row of the second column, up to g2. If there is none, only
-                    ' the first box is drawn.
-                    For ix = ix2 To g2
-                        aa = Form1.ListBox1.Items.Item(ix - 1)
-                        bb = "1"
-                        If InStr(1, aa, bb, CompareMethod.Text) > 0 Then
-                            Exit For
-
-                        End If
-                    Next ix
-
-                    If ix > g2 Then
-                        Exit Sub
-                    End If
-
-                    g_r2 = get_g_rect(groupe02)  '　斜め取り消し線位置設定
-                    h1 = Int(img_l * (g_r2.g_y0 + (0 - g2 + ix) * hight))
-                    w1 = Int(img_r * g_r2.g_x0)
-                    w2 = Int(img_r * (g_r2.g_x1 - g_r2.g_x0))
-                    h2 = Int(img_l * ((g2 - ix) + 1) * hight)
-
-                    p2.Width = 4
-                    p2.Color = Drawing.Color.Lime
-                    gx.DrawRectangle(p2, w1, h1, w2, h2)
-                    h1 = h1 + h2 / 2
-                    gx.DrawLine(p2, w1, h1, xc, ya)
-
-            End Select
+        End Select
         End Using
 
     End Sub
