@@ -42,8 +42,13 @@ Friend Module Ui
         Return files
     End Function
 
-    ''' <summary>Closes every window and forgets the default instances, as a new start of the program.</summary>
+    ''' <summary>Closes every window and forgets the default instances, as a new start of the program.
+    ''' A start names its result folder by the second (make_saving_folder): it waits for the next one.</summary>
     Public Sub Restart()
+        Dim second = Date.Now.Second
+        Do While Date.Now.Second = second
+            Threading.Thread.Sleep(20)
+        Loop
         For Each f In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
         Next
