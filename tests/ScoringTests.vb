@@ -135,6 +135,18 @@ Public Class ScoringTests
     End Sub
 
     <Test>
+    Public Sub LogsAnUnreadableFirstSheetInANewlyChosenResultFolder()
+        Dim f = KeyWithPoints()
+        f.保存設定OToolStripMenuItem.PerformClick()
+        f.Button5.PerformClick()
+        Forms.Form3.TextBox2.Text = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Forms.Form3.OK_Button.PerformClick()
+        Score(f.LinkLabel15, Data("blank.png"), Data("right6.png"))
+        Assert.That(File.ReadAllLines(Result("err_log.csv"), Text.Encoding.Default), Iz.EqualTo({Data("blank.png") & " が読み取れません"}))
+        Assert.That(File.ReadAllLines(Result("採点結果.csv"), Text.Encoding.Default).Length, Iz.EqualTo(2))
+    End Sub
+
+    <Test>
     Public Sub StopsWithAMessageAndGivesTheWindowBackWhenALaterSheetIsNoImage()
         Dim f = KeyWithPoints()
         Dim junk = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")

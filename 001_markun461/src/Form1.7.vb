@@ -238,6 +238,9 @@ Partial Friend Class Form1
                         err_rog_file = Form3.Label1.Text + "\" + "err_log.csv"
                     End If
                     err_log_flg = True
+                    If Dir(Form3.Label1.Text, FileAttribute.Directory) = "" Then
+                        MkDir(Form3.Label1.Text)
+                    End If
                     FileOpen(2, err_rog_file, OpenMode.Append)
                     PrintLine(2, str_file + " が読み取れません")
                     FileClose(2)

@@ -272,6 +272,9 @@ Partial Class Form1
                             err_fname = TextBox10.Text + "\err_log.csv"
                         End If
                         err_log_flg = True
+                        If Dir(TextBox10.Text, vbDirectory) = "" Then
+                            MkDir(TextBox10.Text)
+                        End If
                         FileOpen(2, err_fname, OpenMode.Append)
                         PrintLine(2, infilename + " が読み取れません")
                         FileClose(2)
