@@ -149,8 +149,7 @@ Public Class ScoringTests
     <Test>
     Public Sub StopsWithAMessageAndGivesTheWindowBackWhenALaterSheetIsNoImage()
         Dim f = KeyWithPoints()
-        Dim junk = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
-        File.WriteAllText(junk, "not an image")
+        Dim junk = NotAnImage()
         ExpectFiles(f.dlgOpen, Data("right6.png"), junk)
         ExpectMessage("でエラーです(中断します）")
         Run(Sub() Click(f.LinkLabel15))

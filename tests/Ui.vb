@@ -32,6 +32,13 @@ Friend Module Ui
         Return Forms.Form3.Label1.Text.Replace("\", "/")
     End Function
 
+    ''' <summary>A new file named .png that holds text, not an image.</summary>
+    Public Function NotAnImage() As String
+        Dim name = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
+        File.WriteAllText(name, "not an image")
+        Return name
+    End Function
+
     ''' <summary>n copies of a test sheet under new names in a new folder.</summary>
     Public Function Copies(sheet As String, n As Integer) As String()
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName

@@ -61,8 +61,7 @@ Public Class ViewerTests
     <Test>
     Public Sub GivesTheMainWindowBackWhenNoPickedFileIsAnImage()
         Dim f = StartTrial()
-        Dim text = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
-        File.WriteAllText(text, "not an image")
+        Dim text = NotAnImage()
         ExpectFiles(f.dlgOpen, text)
         ExpectMessage("指定されたファイルはすべて表示できません。")
         Run(Sub() Click(f.LinkLabel17))
