@@ -718,13 +718,14 @@ okok:
             p_3.Width = 4
             Dim loaded As Image = Me.pctSource00.Image
             Me.pctSource00.Image = Form1.pctSource.Image
-            ' Before the first bitmap the picture showed the image that Form6_Load read from the file.
-            If bmp Is Nothing Then loaded.Dispose()
-            ' flg stays True while the bitmap is rebuilt, so Paint returns early instead of
-            ' drawing over a half-built image.
-            If bmp IsNot Nothing Then
+            ' The image shown until now goes: before the first bitmap, the one Form6_Load read from the file.
+            If bmp Is Nothing Then
+                loaded.Dispose()
+            Else
                 bmp.Dispose()
             End If
+            ' flg stays True while the bitmap is rebuilt, so Paint returns early instead of
+            ' drawing over a half-built image.
             bmp = New Bitmap(Me.pctSource00.Image)
             flg = True
             gr = Graphics.FromImage(bmp)
