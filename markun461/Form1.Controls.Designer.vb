@@ -60,4 +60,11 @@ Partial Class Form1
     Friend WithEvents RadioButton20 As RadioButton
     Friend WithEvents RadioButton21 As RadioButton
     Friend WithEvents GroupBox23 As GroupBox
+    Friend WithEvents ファイルFToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 終了EToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ヘルプHToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents オンラインヘルプOToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents ShapeContainer4 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Friend WithEvents LineShape9 As Microsoft.VisualBasic.PowerPacks.LineShape
 End Class
