@@ -34,7 +34,7 @@ Public Class Form6
     Const SWP_NOSIZE As Short = 1S
     Const SWP_NOMOVE As Short = 2S
     Const SWP_SHOWWINDOW As Short = &H40S
-    Dim ccccc As Integer
+    Dim disp_groupe_done As Integer
     Dim shft_count As Integer
     Dim sc_bar As Double
     Dim groupe01 As Integer
@@ -156,7 +156,7 @@ Public Class Form6
         Dim lx As Integer
         Dim groupe_flg As Boolean = False
         paint_flg = 0
-        ccccc = 0
+        disp_groupe_done = 0
         shft_count = 0
         c_flg = ""
         VScrollBar1.Hide()
@@ -246,7 +246,7 @@ Public Class Form6
         pic_h = pctSource00.Height
         sc_bar = 1
         pct_mnu = 0
-        ccccc = 0
+        disp_groupe_done = 0
         ' In survey mode with no stored groups, every line is made readable and worth 1.
         If groupe_flg And Form1.RadioButton11.Checked = True Then
             set_a_point_for_all()
@@ -747,8 +747,8 @@ okok:
             ' The pen width is scaled by the image-to-control ratio so the lines look about 3.5 px
             ' wide on screen. It is halved on the very first call only.
             p_1.Width = Int(3.5 * bmp.Width / Me.pctSource00.Width + 0.5)
-            If Me.ccccc = 0 Then
-                Me.ccccc = 1
+            If Me.disp_groupe_done = 0 Then
+                Me.disp_groupe_done = 1
                 p_1.Width = p_1.Width / 2
             End If
 
