@@ -1357,8 +1357,7 @@ step_2:
         Dim x_2 As Integer
         Dim c_line_0 As Integer
         Dim c_line_1 As Integer
-        Dim aa As String
-        Dim bb As String
+        Dim row_flags As String
         Dim xc As Single
         Dim ya As Single
 
@@ -1465,9 +1464,8 @@ step_2:
                 ' Finds the first read row of the second column, up to g2. If there is none, only
                 ' the first box is drawn.
                 For ix = ix2 To g2
-                    aa = Form1.ListBox1.Items.Item(ix - 1)
-                    bb = "1"
-                    If InStr(1, aa, bb, CompareMethod.Text) > 0 Then
+                    row_flags = Form1.ListBox1.Items.Item(ix - 1)
+                    If InStr(1, row_flags, "1", CompareMethod.Text) > 0 Then
                         Exit For
 
                     End If
