@@ -697,7 +697,7 @@ okok:
         Dim haiten_no_1 As Integer
         Dim tmp_0 As Integer
         Dim tmp_1 As Integer
-        Dim tmp_tmp As Integer
+        Dim first_row_org As Integer
         Dim ii As Integer
         Dim dd As String
         Dim c_height As Integer
@@ -836,7 +836,7 @@ okok:
 
                     Me.l_groupe(i, 2) = haiten_no_1
 
-                    tmp_tmp = Me.l_groupe(i, 1)
+                    first_row_org = Me.l_groupe(i, 1)
                     tmp_0 = 1 + x_g * Int((haiten_no_1 - 1) / x_g)
 
                     ' Second box: from the first read row of the end column to the end of that
@@ -853,7 +853,7 @@ okok:
                     ' row and end at ii, the last row drawn in the first column.
                     If tmp_1 = haiten_no_1 + 1 Then
 
-                        Me.l_groupe(i, 1) = tmp_tmp
+                        Me.l_groupe(i, 1) = first_row_org
                         Me.l_groupe(i, 2) = ii
 
 
@@ -899,7 +899,7 @@ okok:
                     Me.paint_flg = 0
                     ' Only l_groupe(i, 1) is put back here. l_groupe(i, 2) keeps the end of the
                     ' second box.
-                    Me.l_groupe(i, 1) = tmp_tmp
+                    Me.l_groupe(i, 1) = first_row_org
                     ' The connector runs from the top-right of the first box to the top-left of
                     ' the second.
                     gr.DrawLine(p_2, x_g1, y_g1, x, y)
