@@ -147,12 +147,10 @@ Public Class Form6
 
     Private Sub Form6_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim dx As Integer
         Dim ix As Integer
         Dim gx As Integer
         Dim gino As Integer
         Dim gx_start As Integer
-        Dim sc_g_handle As Integer
         Dim lx As Integer
         Dim groupe_flg As Boolean = False
         paint_flg = 0
@@ -259,7 +257,6 @@ Public Class Form6
     End Sub
     Private Function haiten_ban(ByVal x1 As Integer, ByVal y1 As Integer) As Integer
         Dim in1 As Integer
-        Dim haiten_place As groupe_rect
 
         For in1 = 1 To Form1.border_count
             If x1 >= Form1.border_x(in1, 1) And x1 <= Form1.border_x(in1, 2) Then
@@ -517,9 +514,7 @@ Public Class Form6
     Private Function get_kaitouran_no(ByVal cell As cell_poit) As Integer
         Dim i As Integer
         Dim knsu As Integer
-        Dim jsu As Integer
         knsu = Val(Form1.TextBox8.Text)
-        jsu = Val(Form1.TextBox9.Text)
         get_kaitouran_no = 0
 
 
@@ -620,7 +615,6 @@ okok:
         Dim cd As Short
         Dim cd_r As Short
         Dim gx1 As Integer
-        Dim gx2 As Integer
         Dim g1 As Integer
         Dim g2 As Integer
 
@@ -685,7 +679,6 @@ okok:
         Dim h As Single
         Dim w As Single
         Dim x_g As Integer
-        Dim y_g As Integer
 
         Dim x_g0 As Integer
         Dim y_g0 As Integer
@@ -980,23 +973,16 @@ okok:
     End Sub
 
     Private Sub pctSource00_MouseUp(sender As Object, e As MouseEventArgs) Handles pctSource00.MouseUp
-        Dim iz_g1 As Integer
-        Dim x_g1 As Integer
         Dim g1 As Integer
         Dim g2 As Integer
         Dim g3 As Integer
-        Dim haiten_handle_0 As Integer
-        Dim haiten_handle_1 As Integer
         Dim grupe_jikken(333, 3) As Integer
         Dim iz_giv As Integer
-        Dim knsu As Integer
         Dim line_count As Integer
-        Dim ol_jikken(20) As Integer
         Dim ii As Integer
         Dim dd As String
         Dim msss As DialogResult
         Dim gx1 As Integer
-        Dim gx2 As Integer
         Dim d As Integer
         Dim ll As Integer
         Dim ix As Integer
@@ -1336,8 +1322,6 @@ step_2:
     Private Sub pctSource00_Paint(sender As Object, e As PaintEventArgs) Handles pctSource00.Paint
         Dim g1 As Integer
         Dim g2 As Integer
-        Dim y1_x As bit_zahyou
-        Dim y2_x As bit_zahyou
         Dim gx As System.Drawing.Graphics
         Dim g_r1 As groupe_rect
         Dim g_r2 As groupe_rect
@@ -1353,10 +1337,6 @@ step_2:
         Dim w2 As Single
         Dim h1 As Single
         Dim h2 As Single
-        Dim x_1 As Integer
-        Dim x_2 As Integer
-        Dim c_line_0 As Integer
-        Dim c_line_1 As Integer
         Dim row_flags As String
         Dim xc As Single
         Dim ya As Single
@@ -1573,11 +1553,9 @@ step_2:
     End Sub
 
     Private Sub set_a_point_for_all()
-        Dim zz As Integer
         Dim j As Integer
         Dim d_g_count As Integer
         Dim lx As Integer
-        Dim soubi As Integer
         Dim dd As String
         Dim tensuu As Integer
         d_g_count = 0
@@ -1623,14 +1601,12 @@ step_2:
 
     Private Sub set_a_line_for_all()
         Dim lx As Integer
-        Dim line_no As Integer
         Dim in_line(400) As String
         Dim line As String
         Dim out_count As Integer
         Dim in_count As Integer
         Dim l_max As Integer
 
-        line_no = 0
         out_count = 0
         in_count = 0
 
