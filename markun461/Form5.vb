@@ -130,12 +130,12 @@ Public Class Form5
     ''' tab, and each row ends with CRLF.
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim i, j, ARN, imi, imx, jmi, jmx, input_row As Integer
+        Dim i, j, cell_idx, imi, imx, jmi, jmx, sel_count As Integer
         Dim input_buf As String = ""
 
         If DataGridView1.Visible Then
-            input_row = DataGridView1.GetCellCount(DataGridViewElementStates.Selected)
-            If input_row > 0 Then
+            sel_count = DataGridView1.GetCellCount(DataGridViewElementStates.Selected)
+            If sel_count > 0 Then
                 ' The start values exceed any index, so the first selected cell sets the minimum.
                 imi = 100000
                 imx = 0
@@ -148,13 +148,13 @@ Public Class Form5
                     jmx = DataGridView1.ColumnCount - 1
                 Else
                     With DataGridView1
-                        For i = 0 To input_row - 1
-                            ARN = .SelectedCells(i).RowIndex
-                            If imi > ARN Then imi = ARN
-                            If imx < ARN Then imx = ARN
-                            ARN = .SelectedCells(i).ColumnIndex
-                            If jmi > ARN Then jmi = ARN
-                            If jmx < ARN Then jmx = ARN
+                        For i = 0 To sel_count - 1
+                            cell_idx = .SelectedCells(i).RowIndex
+                            If imi > cell_idx Then imi = cell_idx
+                            If imx < cell_idx Then imx = cell_idx
+                            cell_idx = .SelectedCells(i).ColumnIndex
+                            If jmi > cell_idx Then jmi = cell_idx
+                            If jmx < cell_idx Then jmx = cell_idx
                         Next
                     End With
                 End If
@@ -170,8 +170,8 @@ Public Class Form5
             End If
 
         Else
-            input_row = DataGridView2.GetCellCount(DataGridViewElementStates.Selected)
-            If input_row > 0 Then
+            sel_count = DataGridView2.GetCellCount(DataGridViewElementStates.Selected)
+            If sel_count > 0 Then
                 imi = 100000
                 imx = 0
                 jmi = 1000000
@@ -183,13 +183,13 @@ Public Class Form5
                     jmx = DataGridView2.ColumnCount - 1
                 Else
                     With DataGridView2
-                        For i = 0 To input_row - 1
-                            ARN = .SelectedCells(i).RowIndex
-                            If imi > ARN Then imi = ARN
-                            If imx < ARN Then imx = ARN
-                            ARN = .SelectedCells(i).ColumnIndex
-                            If jmi > ARN Then jmi = ARN
-                            If jmx < ARN Then jmx = ARN
+                        For i = 0 To sel_count - 1
+                            cell_idx = .SelectedCells(i).RowIndex
+                            If imi > cell_idx Then imi = cell_idx
+                            If imx < cell_idx Then imx = cell_idx
+                            cell_idx = .SelectedCells(i).ColumnIndex
+                            If jmi > cell_idx Then jmi = cell_idx
+                            If jmx < cell_idx Then jmx = cell_idx
                         Next
                     End With
 
