@@ -253,8 +253,7 @@ Public Class Form5
         ' string, so no two positions share the same character.
         cmbo_text_sub(8) = "0a1b2c3d4e5f6g7h8i9"
         cmbo_text_sub(9) = "1a2b3c4d5e6f7g8h9i0"
-        Dim p_lens, list_len, lens As Integer
-        p_lens = 0
+        Dim list_len, lens As Integer
         lens = 0
         list_len = 0
         For i = 1 To DataGridView2.ColumnCount - 3
