@@ -48,7 +48,6 @@ Public Class Form6
     ''' </summary>
     Dim l_groupe(333, 3) As Integer
     Dim l_groupe_count As Integer
-    Dim bai As Double
     Dim pic_w As Integer
     Dim pic_h As Integer
     Dim groupe_org(304, 3) As Integer
@@ -56,25 +55,12 @@ Public Class Form6
     Dim mouse_down As Boolean
     Dim groupe_handle1 As Integer
     Dim groupe_handle2 As Integer
-    Dim groupe_handle0 As Integer
-    Dim groupe_handle_count As Integer
-    Dim no_groupe_handle1 As cell_poit
     Dim no_groupe_handle2 As cell_poit
-    Dim pct_mnu As Integer
-    Dim haiten_no_0 As Integer
-    Dim haiten_no_1 As Integer
     Dim sheet_dat(333) As String
-    Dim tokubetu As Integer
-    Dim pointinpok As Boolean
-    Dim l_OK_count As Integer
-    Dim l_OK_no(20) As Integer
     Dim flg As Boolean
-    Dim readflg As Integer
     Dim bmp As Bitmap
     Dim haiten_place As groupe_rect
-    Dim mouse_shft_down_width As Integer
     Dim tmp_groupe_handle As Integer
-    Dim sft_g_handle As Integer
     Dim c_flg As String
     Private Sub end_()
         Dim msgg As String
@@ -235,15 +221,12 @@ Public Class Form6
         GroupBox2.Left = Panel2.Left
         groupe_handle1 = 0
         groupe_handle2 = 0
-        tokubetu = 0
-        bai = 0
         set_sum()
 
         pctSource00.Image = Image.FromFile(Form1.parameter)
         pic_w = pctSource00.Width
         pic_h = pctSource00.Height
         sc_bar = 1
-        pct_mnu = 0
         disp_groupe_done = 0
         ' In survey mode with no stored groups, every line is made readable and worth 1.
         If groupe_flg And Form1.RadioButton11.Checked = True Then
@@ -252,7 +235,6 @@ Public Class Form6
 
         End If
         disp_groupe()
-        pointinpok = False
 
     End Sub
     Private Function haiten_ban(ByVal x1 As Integer, ByVal y1 As Integer) As Integer
@@ -622,7 +604,6 @@ okok:
         sd_r = GetAsyncKeyState(Keys.RShiftKey)
         cd = GetAsyncKeyState(Keys.LControlKey)
         cd_r = GetAsyncKeyState(Keys.RControlKey)
-        mouse_shft_down_width = 0
         ' Drag selection works only with no Shift or Ctrl held, so that linked selection made by
         ' clicks is not overwritten.
         If sd < 0 Or sd_r < 0 Or cd < 0 Or cd_r < 0 Then
@@ -733,7 +714,6 @@ okok:
             c_height = Int(9 * (Km_hei / f.Height) + 0.5)
             f.Dispose()
             f = New System.Drawing.Font("ＭＳ ゴシック", c_height, FontStyle.Bold)
-            Me.bai = 1
             zahyou = 0 ' 配点設定値
 
 
