@@ -135,8 +135,6 @@ Partial Friend Class Form1
         org_f_0 = dlgOpen.Filter
         org_f_1 = dlgOpen.FileName
         pctSource.Top = 0
-        Dim s1 As String
-        s1 = Space(255)
         Call disp_seikai_set(False)
         read_end = False
         flg = False
