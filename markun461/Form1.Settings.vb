@@ -194,12 +194,8 @@ Exit_jmp:
     End Sub
     Private Sub markuninfo_file_read()
         Dim buf As String
-        Dim CR As String
         Dim vard As Integer
         Dim chksub(1) As Boolean
-        Dim timeinfo As Date = Date.Now
-        Dim w_date As String = ""
-        Dim w_time As String = ""
         ' Maps a stored 0 or 1 to False or True; any other stored number goes out of range and
         ' jumps to Err_handle.
         chksub(1) = True
@@ -213,7 +209,6 @@ Exit_jmp:
         ' of the controls.
         FileOpen(1, doc_folder + "\markuninfo\markuninfo.txt", OpenMode.Input)
         buf = ""
-        CR = ""
 
         buf = LineInput(1)
         buf = RTrim(LTrim(buf))
@@ -303,15 +298,6 @@ exit_fn:
 
     Private Sub folder_set() ' 作業保存経路の決定
 
-        Dim f0 As String
-        Dim s3 As String
-        Dim CR As String
-        Dim directorybuf As String
-
-        f0 = ""
-        CR = "1"
-        directorybuf = doc_folder
-        s3 = doc_folder + "\markuninfo\markuninfo.txt"
         markunifofile_name = doc_folder + "\markuninfo\markuninfo.txt"
         ' The file is created first so that the read below finds every line.
         If File.Exists(markunifofile_name) = False Then
