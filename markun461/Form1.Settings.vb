@@ -330,19 +330,16 @@ exit_fn:
 
     Private Sub make_saving_folder()
         Dim folder_name As String
-        Dim folder_root As String
-        Dim s1 As System.IO.DirectoryInfo
+        Dim folder_status As String
         Dim TimeInfo As Date = Date.Now
         Dim w_date As String
-        Dim time_s As String
-        Dim labtextbufer As String
 
         folder_name = RTrim(LTrim(Form3.TextBox2.Text))
-        folder_root = markun_result_chk(folder_name)
-        If folder_root = "無い" Then
+        folder_status = markun_result_chk(folder_name)
+        If folder_status = "無い" Then
             ' Only the root folder is created; the dated subfolder path is only built and shown
             ' here.
-            s1 = Directory.CreateDirectory(folder_name)
+            Directory.CreateDirectory(folder_name)
         End If
         w_date = TimeInfo.ToString("yyyy-MM-dd[HHmmss]")
         ' An empty folder_name fails here, because Substring gets a start of -1.
