@@ -361,14 +361,8 @@ exit_fn:
         Dim resultInfo As DialogResult
         Dim dgbuf As Integer
         Dim sf1 As StreamReader
-        Dim org_inii(90) As String
-        Dim dgr1(10) As String
         Dim i0 As Integer
-        Dim cmbo0 As String
-        Dim cmbo1 As String
-        Dim winpath As String
 
-        winpath = GetEnvironmentVariable("windir")
         doc_folder = GetFolderPath(SpecialFolder.MyDocuments)
         ' The list includes this process, so an upper bound above 0 means another copy is already
         ' running.
@@ -418,7 +412,6 @@ exit_fn:
         Form3.ComboBox3.SelectedIndex = 0
 
         Dim buf_2 As String = ""
-        Dim buf_1 As String = ""
         Dim buf_0 As String = ""
 
 
@@ -544,7 +537,6 @@ Further_step:
             make_saving_folder()
         End If
         ComboBox3.SelectedIndex = ComboBox2.SelectedIndex
-        buf = RTrim(LTrim(Form3.TextBox2.Text))
         ' st_flg is True only while this load sequence runs.
         st_flg = False
 
@@ -606,8 +598,6 @@ Further_step:
     End Function
 
     Private Sub set_groupe_data()
-        Dim resultInfo As DialogResult
-        Dim buf_0 As String
 
         ' "/////" marks that no answer file has been chosen.
         If parameter = "/////" Then
@@ -680,7 +670,6 @@ Further_step:
         Dim b_w_buf As Integer
         Dim k As Integer
         Dim cmbo_buf As String
-        Dim buf As String
         Dim gikou_flg As Integer
 
         item_cnt = ListBox1.Items.Count
@@ -692,7 +681,6 @@ Further_step:
                 b_or_w(rs_cnt, j) = j
             Next j
             wrk_cnt = 1
-            buf = ""
             cmbo_buf = CType(ListBox1.Items(rs_cnt - 1), String)
             cmbo_buf = RTrim(LTrim(cmbo_buf))
             If cmbo_buf = "終端" Then
