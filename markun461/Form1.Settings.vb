@@ -633,28 +633,28 @@ Further_step:
     ''' True shows the image-processing view and False shows the guide view; Panel7 appears only in
     ''' the guide view, and only when RadioButton11 is checked.
     ''' </summary>
-    Private Sub disp_seikai_set(___flg As Boolean)
-        Panel1.Visible = ___flg
-        Panel7.Visible = (Not ___flg) And RadioButton11.Checked
-        PictureBox5.Visible = Not ___flg
-        PictureBox6.Visible = Not ___flg
-        pctSource.Visible = ___flg
-        ProgressBar1.Visible = ___flg
-        Label17.Visible = Not ___flg
-        Label15.Visible = Not ___flg
-        LinkLabel12.Visible = Not ___flg
-        LinkLabel15.Visible = Not ___flg
-        LinkLabel12.Visible = Not ___flg
-        GroupBox13.Visible = Not ___flg
-        GroupBox12.Visible = Not ___flg
-        GroupBox11.Visible = Not ___flg
-        PictureBox3.Visible = Not ___flg
-        PictureBox4.Visible = Not ___flg
-        Button3.Visible = ___flg
-        Button8.Visible = ___flg
-        Button6.Visible = ___flg
-        Button7.Visible = ___flg
-        LinkLabel16.Visible = Not ___flg
+    Private Sub disp_seikai_set(show_image_view As Boolean)
+        Panel1.Visible = show_image_view
+        Panel7.Visible = (Not show_image_view) And RadioButton11.Checked
+        PictureBox5.Visible = Not show_image_view
+        PictureBox6.Visible = Not show_image_view
+        pctSource.Visible = show_image_view
+        ProgressBar1.Visible = show_image_view
+        Label17.Visible = Not show_image_view
+        Label15.Visible = Not show_image_view
+        LinkLabel12.Visible = Not show_image_view
+        LinkLabel15.Visible = Not show_image_view
+        LinkLabel12.Visible = Not show_image_view
+        GroupBox13.Visible = Not show_image_view
+        GroupBox12.Visible = Not show_image_view
+        GroupBox11.Visible = Not show_image_view
+        PictureBox3.Visible = Not show_image_view
+        PictureBox4.Visible = Not show_image_view
+        Button3.Visible = show_image_view
+        Button8.Visible = show_image_view
+        Button6.Visible = show_image_view
+        Button7.Visible = show_image_view
+        LinkLabel16.Visible = Not show_image_view
     End Sub
     ''' <summary>
     ''' For each answer-list line up to "終端", the columns marked '1' (first 20 characters only) are
