@@ -31,13 +31,13 @@ Partial Friend Class Form1
     Friend WithEvents LinkLabel5 As System.Windows.Forms.LinkLabel
 
     Private Sub read_seikai_data_file()
-        Dim fnam As String
+        Dim fnam_org As String
         Dim cur_path_org, ff, ftyp_org As String
         Dim i, j, k, l, ii, jj As Integer
         Dim ret_val As DialogResult
 
         ' The dialog's name, filter and folder are put back at the end of a successful read.
-        fnam = dlgOpen.FileName
+        fnam_org = dlgOpen.FileName
         ftyp_org = dlgOpen.Filter
         cur_path_org = dlgOpen.InitialDirectory
         dlgOpen.FileName = "*.mrkn"
@@ -134,7 +134,7 @@ Partial Friend Class Form1
         FileClose(1)
 
         LinkLabel5.LinkVisited = True
-        dlgOpen.FileName = fnam
+        dlgOpen.FileName = fnam_org
         dlgOpen.Filter = ftyp_org
         dlgOpen.InitialDirectory = cur_path_org
         const_borderflg = True
