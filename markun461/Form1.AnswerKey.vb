@@ -534,8 +534,7 @@ L0:
         Select Case read_end
             Case True
                 i = MsgBox("読み取った正解(アンケート定義)画像の編集を中断し,同じ画像を再読み込みします。よろしいですか。...Y/N", vbYesNo)
-                ' 7 is vbNo.
-                If i = 7 Then
+                If i = vbNo Then
                     Me.Enabled = True
                     Exit Sub
                 End If
