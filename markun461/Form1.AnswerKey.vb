@@ -630,7 +630,7 @@ L0:
     End Sub
 
     Private Sub get_zahyou(cell_x As Integer, cell_y As Integer)
-        Dim tmp_x, tmp_y, k, j, seg, ua, ub, uc, ud, kk As Double
+        Dim seg, kk As Double
 
         ' Values below 0 are rewritten as 1 and values above 96 as 100. A non-numeric entry raises
         ' an error in the division.
@@ -644,9 +644,6 @@ L0:
             TextBox7.Text = 100
         End If
 
-        j = 0.75
-        k = 1 - j
-
         ' get_angle_new must have run first to fill pos_x, vvx, uuy and vvy. Otherwise both
         ' coordinates come back as 0.
         If get_angle_flg = False Then
@@ -657,7 +654,6 @@ L0:
             Exit Sub
         End If
 
-        tmp_x = cell_x
         seg = 1
         ' Picks the corner a cell is measured from: seg 1 upper left, 2 lower left, 3 lower right,
         ' 4 upper right, the same numbering as corner_x/corner_y. A cell exactly on a half line
