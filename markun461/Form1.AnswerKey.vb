@@ -202,12 +202,8 @@ L0:
 
     Private Sub all_clear()
 
-        Dim m, i, j As Integer
-        Dim t_body(Max_groupe_count) As Integer
+        Dim m As Integer
 
-        For m = 0 To Max_groupe_count
-            t_body(m) = 0
-        Next
         For m = 1 To Max_groupe_count
             groupe(m, 1) = 0
             groupe(m, 2) = 0
