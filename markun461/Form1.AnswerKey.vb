@@ -434,10 +434,7 @@ L0:
         Dim ii, jj As Integer
         Dim ww, hh As Integer
         Dim row_str As String
-        Dim pp1 As New Font("ＭＳ ゴシック", 8)
-        Dim jpg_fn() As String = {"\mksheet00.jpg", "\mksheet01.jpg", "\mksheet02.jpg", "\mksheet03.jpg"}
         Dim q_no As Integer = 1
-        Dim t_no As Integer = ComboBox3.SelectedIndex
         If border_count < 1 Then
             Exit Sub
         End If
