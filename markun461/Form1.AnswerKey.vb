@@ -320,7 +320,7 @@ L0:
         Dim xx, yy As Double
         Dim ii, jj As Integer
         Dim ww, hh As Integer
-        Dim str As String
+        Dim row_str As String
         Dim pp As New Font("ＭＳ ゴシック", 8)
         Dim jpg_fn() As String = {"\mksheet00.jpg", "\mksheet01.jpg", "\mksheet02.jpg", "\mksheet03.jpg"}
         Dim t_no As Integer = ComboBox3.SelectedIndex
@@ -367,16 +367,16 @@ L0:
             ' grid rows are skipped. With hyou_tate_su = 33, question 31 lands in block 2 at row
             ' 31 - 30 + 3 = 4.
             ii = Int((i - 1) / (hyou_tate_su - 3)) + 1
-            str = ListBox1.Items(i - 1)
+            row_str = ListBox1.Items(i - 1)
             k = yy * (i - (ii - 1) * (hyou_tate_su - 3) + 3)
 
-            For j = 1 To Len(str)
+            For j = 1 To Len(row_str)
                 If border_x(ii, 1) >= Val(TextBox9.Text) Then
                     Exit For
                 End If
                 px = border_x(ii, 1) * xx + (j - 1) * xx
 
-                If Mid(str, j, 1) = "1" Then
+                If Mid(row_str, j, 1) = "1" Then
                     g.FillRectangle(Brushes.DeepSkyBlue, px, k, ww, hh)
                 Else
                     g.DrawRectangle(Pens.LightGray, px, k, ww, hh)
