@@ -31,13 +31,13 @@ Partial Friend Class Form1
     Friend WithEvents LinkLabel5 As System.Windows.Forms.LinkLabel
 
     Private Sub read_seikai_data_file()
-        Dim fnam As String
+        Dim fnam_org As String
         Dim cur_path_org, ff, ftyp_org As String
         Dim i, j, k, l, ii, jj As Integer
         Dim ret_val As DialogResult
 
         ' The dialog's name, filter and folder are put back at the end of a successful read.
-        fnam = dlgOpen.FileName
+        fnam_org = dlgOpen.FileName
         ftyp_org = dlgOpen.Filter
         cur_path_org = dlgOpen.InitialDirectory
         dlgOpen.FileName = "*.mrkn"
@@ -134,7 +134,7 @@ Partial Friend Class Form1
         FileClose(1)
 
         LinkLabel5.LinkVisited = True
-        dlgOpen.FileName = fnam
+        dlgOpen.FileName = fnam_org
         dlgOpen.Filter = ftyp_org
         dlgOpen.InitialDirectory = cur_path_org
         const_borderflg = True
@@ -202,12 +202,8 @@ L0:
 
     Private Sub all_clear()
 
-        Dim m, i, j As Integer
-        Dim t_body(Max_groupe_count) As Integer
+        Dim m As Integer
 
-        For m = 0 To Max_groupe_count
-            t_body(m) = 0
-        Next
         For m = 1 To Max_groupe_count
             groupe(m, 1) = 0
             groupe(m, 2) = 0
@@ -324,7 +320,7 @@ L0:
         Dim xx, yy As Double
         Dim ii, jj As Integer
         Dim ww, hh As Integer
-        Dim str As String
+        Dim row_str As String
         Dim pp As New Font("ＭＳ ゴシック", 8)
         Dim jpg_fn() As String = {"\mksheet00.jpg", "\mksheet01.jpg", "\mksheet02.jpg", "\mksheet03.jpg"}
         Dim t_no As Integer = ComboBox3.SelectedIndex
@@ -371,16 +367,16 @@ L0:
             ' grid rows are skipped. With hyou_tate_su = 33, question 31 lands in block 2 at row
             ' 31 - 30 + 3 = 4.
             ii = Int((i - 1) / (hyou_tate_su - 3)) + 1
-            str = ListBox1.Items(i - 1)
+            row_str = ListBox1.Items(i - 1)
             k = yy * (i - (ii - 1) * (hyou_tate_su - 3) + 3)
 
-            For j = 1 To Len(str)
+            For j = 1 To Len(row_str)
                 If border_x(ii, 1) >= Val(TextBox9.Text) Then
                     Exit For
                 End If
                 px = border_x(ii, 1) * xx + (j - 1) * xx
 
-                If Mid(str, j, 1) = "1" Then
+                If Mid(row_str, j, 1) = "1" Then
                     g.FillRectangle(Brushes.DeepSkyBlue, px, k, ww, hh)
                 Else
                     g.DrawRectangle(Pens.LightGray, px, k, ww, hh)
@@ -438,10 +434,7 @@ L0:
         Dim ii, jj As Integer
         Dim ww, hh As Integer
         Dim row_str As String
-        Dim pp1 As New Font("ＭＳ ゴシック", 8)
-        Dim jpg_fn() As String = {"\mksheet00.jpg", "\mksheet01.jpg", "\mksheet02.jpg", "\mksheet03.jpg"}
         Dim q_no As Integer = 1
-        Dim t_no As Integer = ComboBox3.SelectedIndex
         If border_count < 1 Then
             Exit Sub
         End If
@@ -534,8 +527,7 @@ L0:
         Select Case read_end
             Case True
                 i = MsgBox("読み取った正解(アンケート定義)画像の編集を中断し,同じ画像を再読み込みします。よろしいですか。...Y/N", vbYesNo)
-                ' 7 is vbNo.
-                If i = 7 Then
+                If i = vbNo Then
                     Me.Enabled = True
                     Exit Sub
                 End If
@@ -631,7 +623,7 @@ L0:
     End Sub
 
     Private Sub get_zahyou(cell_x As Integer, cell_y As Integer)
-        Dim tmp_x, tmp_y, k, j, seg, ua, ub, uc, ud, kk As Double
+        Dim seg, kk As Double
 
         ' Values below 0 are rewritten as 1 and values above 96 as 100. A non-numeric entry raises
         ' an error in the division.
@@ -645,9 +637,6 @@ L0:
             TextBox7.Text = 100
         End If
 
-        j = 0.75
-        k = 1 - j
-
         ' get_angle_new must have run first to fill pos_x, vvx, uuy and vvy. Otherwise both
         ' coordinates come back as 0.
         If get_angle_flg = False Then
@@ -658,7 +647,6 @@ L0:
             Exit Sub
         End If
 
-        tmp_x = cell_x
         seg = 1
         ' Picks the corner a cell is measured from: seg 1 upper left, 2 lower left, 3 lower right,
         ' 4 upper right, the same numbering as corner_x/corner_y. A cell exactly on a half line

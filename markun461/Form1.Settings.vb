@@ -194,12 +194,8 @@ Exit_jmp:
     End Sub
     Private Sub markuninfo_file_read()
         Dim buf As String
-        Dim CR As String
         Dim vard As Integer
         Dim chksub(1) As Boolean
-        Dim timeinfo As Date = Date.Now
-        Dim w_date As String = ""
-        Dim w_time As String = ""
         ' Maps a stored 0 or 1 to False or True; any other stored number goes out of range and
         ' jumps to Err_handle.
         chksub(1) = True
@@ -213,7 +209,6 @@ Exit_jmp:
         ' of the controls.
         FileOpen(1, doc_folder + "\markuninfo\markuninfo.txt", OpenMode.Input)
         buf = ""
-        CR = ""
 
         buf = LineInput(1)
         buf = RTrim(LTrim(buf))
@@ -303,15 +298,6 @@ exit_fn:
 
     Private Sub folder_set() ' 作業保存経路の決定
 
-        Dim f0 As String
-        Dim s3 As String
-        Dim CR As String
-        Dim directorybuf As String
-
-        f0 = ""
-        CR = "1"
-        directorybuf = doc_folder
-        s3 = doc_folder + "\markuninfo\markuninfo.txt"
         markunifofile_name = doc_folder + "\markuninfo\markuninfo.txt"
         ' The file is created first so that the read below finds every line.
         If File.Exists(markunifofile_name) = False Then
@@ -344,19 +330,16 @@ exit_fn:
 
     Private Sub make_saving_folder()
         Dim folder_name As String
-        Dim folder_root As String
-        Dim s1 As System.IO.DirectoryInfo
+        Dim folder_status As String
         Dim TimeInfo As Date = Date.Now
         Dim w_date As String
-        Dim time_s As String
-        Dim labtextbufer As String
 
         folder_name = RTrim(LTrim(Form3.TextBox2.Text))
-        folder_root = markun_result_chk(folder_name)
-        If folder_root = "無い" Then
+        folder_status = markun_result_chk(folder_name)
+        If folder_status = "無い" Then
             ' Only the root folder is created; the dated subfolder path is only built and shown
             ' here.
-            s1 = Directory.CreateDirectory(folder_name)
+            Directory.CreateDirectory(folder_name)
         End If
         w_date = TimeInfo.ToString("yyyy-MM-dd[HHmmss]")
         ' An empty folder_name fails here, because Substring gets a start of -1.
@@ -378,14 +361,8 @@ exit_fn:
         Dim resultInfo As DialogResult
         Dim dgbuf As Integer
         Dim sf1 As StreamReader
-        Dim org_inii(90) As String
-        Dim dgr1(10) As String
         Dim i0 As Integer
-        Dim cmbo0 As String
-        Dim cmbo1 As String
-        Dim winpath As String
 
-        winpath = GetEnvironmentVariable("windir")
         doc_folder = GetFolderPath(SpecialFolder.MyDocuments)
         ' The list includes this process, so an upper bound above 0 means another copy is already
         ' running.
@@ -435,7 +412,6 @@ exit_fn:
         Form3.ComboBox3.SelectedIndex = 0
 
         Dim buf_2 As String = ""
-        Dim buf_1 As String = ""
         Dim buf_0 As String = ""
 
 
@@ -561,7 +537,6 @@ Further_step:
             make_saving_folder()
         End If
         ComboBox3.SelectedIndex = ComboBox2.SelectedIndex
-        buf = RTrim(LTrim(Form3.TextBox2.Text))
         ' st_flg is True only while this load sequence runs.
         st_flg = False
 
@@ -623,8 +598,6 @@ Further_step:
     End Function
 
     Private Sub set_groupe_data()
-        Dim resultInfo As DialogResult
-        Dim buf_0 As String
 
         ' "/////" marks that no answer file has been chosen.
         If parameter = "/////" Then
@@ -660,28 +633,28 @@ Further_step:
     ''' True shows the image-processing view and False shows the guide view; Panel7 appears only in
     ''' the guide view, and only when RadioButton11 is checked.
     ''' </summary>
-    Private Sub disp_seikai_set(___flg As Boolean)
-        Panel1.Visible = ___flg
-        Panel7.Visible = (Not ___flg) And RadioButton11.Checked
-        PictureBox5.Visible = Not ___flg
-        PictureBox6.Visible = Not ___flg
-        pctSource.Visible = ___flg
-        ProgressBar1.Visible = ___flg
-        Label17.Visible = Not ___flg
-        Label15.Visible = Not ___flg
-        LinkLabel12.Visible = Not ___flg
-        LinkLabel15.Visible = Not ___flg
-        LinkLabel12.Visible = Not ___flg
-        GroupBox13.Visible = Not ___flg
-        GroupBox12.Visible = Not ___flg
-        GroupBox11.Visible = Not ___flg
-        PictureBox3.Visible = Not ___flg
-        PictureBox4.Visible = Not ___flg
-        Button3.Visible = ___flg
-        Button8.Visible = ___flg
-        Button6.Visible = ___flg
-        Button7.Visible = ___flg
-        LinkLabel16.Visible = Not ___flg
+    Private Sub disp_seikai_set(show_image_view As Boolean)
+        Panel1.Visible = show_image_view
+        Panel7.Visible = (Not show_image_view) And RadioButton11.Checked
+        PictureBox5.Visible = Not show_image_view
+        PictureBox6.Visible = Not show_image_view
+        pctSource.Visible = show_image_view
+        ProgressBar1.Visible = show_image_view
+        Label17.Visible = Not show_image_view
+        Label15.Visible = Not show_image_view
+        LinkLabel12.Visible = Not show_image_view
+        LinkLabel15.Visible = Not show_image_view
+        LinkLabel12.Visible = Not show_image_view
+        GroupBox13.Visible = Not show_image_view
+        GroupBox12.Visible = Not show_image_view
+        GroupBox11.Visible = Not show_image_view
+        PictureBox3.Visible = Not show_image_view
+        PictureBox4.Visible = Not show_image_view
+        Button3.Visible = show_image_view
+        Button8.Visible = show_image_view
+        Button6.Visible = show_image_view
+        Button7.Visible = show_image_view
+        LinkLabel16.Visible = Not show_image_view
     End Sub
     ''' <summary>
     ''' For each answer-list line up to "終端", the columns marked '1' (first 20 characters only) are
@@ -697,7 +670,6 @@ Further_step:
         Dim b_w_buf As Integer
         Dim k As Integer
         Dim cmbo_buf As String
-        Dim buf As String
         Dim gikou_flg As Integer
 
         item_cnt = ListBox1.Items.Count
@@ -709,7 +681,6 @@ Further_step:
                 b_or_w(rs_cnt, j) = j
             Next j
             wrk_cnt = 1
-            buf = ""
             cmbo_buf = CType(ListBox1.Items(rs_cnt - 1), String)
             cmbo_buf = RTrim(LTrim(cmbo_buf))
             If cmbo_buf = "終端" Then
