@@ -20,15 +20,15 @@ Partial Friend Class Form1
     Private paper_size_index As Integer
 
     Private Sub disp_result()
-        Dim test As Integer
-        Dim bbb_org As String
-        Dim aa As Integer = 0
+        Dim last_index As Integer
+        Dim org_title As String
+        Dim load_index As Integer = 0
         dlgOpen.Multiselect = True
         dlgOpen.Filter = org_f_0
         dlgOpen.FileName = org_f_1
         dlgOpen.InitialDirectory = TextBox10.Text
         ' The title saved here is put back at l4.
-        bbb_org = dlgOpen.Title
+        org_title = dlgOpen.Title
         dlgOpen.Title = "表示または印刷の対象画像を全て指定してください。"
         Form2.Button3.Text = "全選択"
         ' Cancel or an empty selection leaves before Form2's list is touched.
@@ -37,15 +37,15 @@ Partial Friend Class Form1
         End If
         LinkLabel17.LinkColor = LinkLabel17.VisitedLinkColor
         Form2.ListBox1.Items.Clear()
-        test = dlgOpen.FileNames.Length - 1
-        ' test is the last index, so 9 means ten files: picking 15 lists files 0 to 9. The notice
+        last_index = dlgOpen.FileNames.Length - 1
+        ' A last_index of 9 means ten files: picking 15 lists files 0 to 9. The notice
         ' also appears when exactly ten are picked.
-        If test >= 9 And passformdispflg = False Then
-            test = 9
+        If last_index >= 9 And passformdispflg = False Then
+            last_index = 9
             MsgBox("試用版につき、表示ファイル数は10以下となります。", , "試用版告知")
         End If
         Dim i As Integer
-        For i = 0 To test
+        For i = 0 To last_index
             Form2.ListBox1.Items.Add(dlgOpen.FileNames(i))
         Next i
         Me.Enabled = False
@@ -53,20 +53,20 @@ Partial Friend Class Form1
         Form2.ListBox1.Left = Me.Width - Form2.ListBox1.Width * 1.3
         Form2.PictureBox1.Width = pctSource.Width
         Form2.PictureBox1.Height = pctSource.Height
-        ' Files are tried in list order. aa ends as the index of the first one that loads, and
+        ' Files are tried in list order. load_index ends as the index of the first one that loads, and
         ' that entry is selected at l3.
         On Error GoTo l1
 l0:
-        Form2.PictureBox1.Image = System.Drawing.Image.FromFile(dlgOpen.FileNames(aa))
+        Form2.PictureBox1.Image = System.Drawing.Image.FromFile(dlgOpen.FileNames(load_index))
         GoTo l3
 l1:
-        aa = aa + 1
-        If aa < Form2.ListBox1.Items.Count Then
+        load_index = load_index + 1
+        If load_index < Form2.ListBox1.Items.Count Then
             ' Resume, not GoTo, is needed to try the next file. It ends the handler, so a failure
             ' on that file is trapped again instead of being raised.
             Resume l0
         End If
-        aa = 0
+        load_index = 0
         Form2.ListBox1.Items.Clear()
         Me.Enabled = True
         MsgBox("指定されたファイルはすべて表示できません。", , "エラー")
@@ -76,7 +76,7 @@ l1:
 l3:
         On Error GoTo 0
         If Form2.ListBox1.Items.Count <= 0 Then GoTo l4
-        Form2.ListBox1.SelectedIndex = aa
+        Form2.ListBox1.SelectedIndex = load_index
         ' With the Win32 meanings, -1 makes Form2 topmost and moves it to 0,0 while keeping its
         ' size. -2 takes this form out of topmost, and &H2 keeps its position.
         SetWindowPos(Form2.Handle.ToInt32, -1, 0, 0, 0, 0, 1)
@@ -85,7 +85,7 @@ l3:
         Form2.Show()
         LinkLabel20.LinkColor = LinkLabel20.VisitedLinkColor
 l4:
-        dlgOpen.Title = bbb_org
+        dlgOpen.Title = org_title
     End Sub
 
 End Class
