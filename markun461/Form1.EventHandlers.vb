@@ -35,8 +35,7 @@ Partial Friend Class Form1
             If get_str = "" Then get_str = "B"
             id_str = id_str & get_str
         Next
-        Dim id_sym As String = "'" + id_str
-        Return id_sym
+        Return "'" + id_str
     End Function
     Private Sub LinkLabel11_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
         Me.Enabled = False
@@ -270,7 +269,6 @@ put_back:
     ''' </summary>
     Private Sub LinkLabel18_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)  '正解読込み
         Dim str_formnam As String
-        Dim seikai As Integer
         Dim orgin_x, orgin_y, orgin_wide As Integer
 
         Dim oksw As DialogResult
@@ -282,7 +280,7 @@ put_back:
         str_formnam = RTrim(LTrim(str_formnam))
 
         If str_formnam = "" Then
-            seikai = MsgBox("ファイル " + str_formnam + " はありません。", MsgBoxStyle.YesNo, "エラー")
+            MsgBox("ファイル " + str_formnam + " はありません。", MsgBoxStyle.YesNo, "エラー")
             Exit Sub
         End If
 
@@ -761,9 +759,6 @@ L0:
     End Sub
 
     Private Sub LinkLabel18_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel18.LinkClicked
-        Dim saiten_folde As String
-
-        saiten_folde = "123456789ABCDEFGHIJKLMNOPQRSTU"
 
 
         Me.WindowState = FormWindowState.Minimized
