@@ -11,25 +11,24 @@ Partial Friend Class Form1
 
     ''' <summary>
     ''' Grades every selected sheet. It appends one line per sheet to the result CSV and to the mark
-    ''' CSV, adds a row to both grids, and when flg99 is True draws the analysis overlay.
+    ''' CSV, adds a row to both grids, and when draw_analysis is True draws the analysis overlay.
     ''' RadioButton5/6 are always restored to their state on entry.
     ''' </summary>
-    Private Sub saiten_2(ByVal flg99 As Boolean)   '99は分析結果画像を作成するかどうか
-        Dim temp, i, j, l, k, pos, sen_w, su, m_, n_, sen_x2, sen_y, kakko_x, gyou2, gyounum, moji_size, bai As Integer
-        Dim jissen_flg(2) As Boolean
+    Private Sub saiten_2(ByVal draw_analysis As Boolean)   '99は分析結果画像を作成するかどうか
+        Dim temp, i, j, l, k, pos, su, m_, n_, sen_x2, sen_y, kakko_x, gyou2, gyounum, moji_size, bai As Integer
         Dim result_char(1500) As String
         Dim result_mark(1500) As String
         Dim result_mark_text(1500) As String
         Dim seikai, str_file, test_file As String
         Dim retsu, tokuten, manten As Single
         Dim haba, tate_haba As Integer
-        Dim first, haiten_flg As Boolean
+        Dim haiten_flg As Boolean
         Dim ver_id As Integer
 
         Dim sort_num_first(3) As Double
         Dim sort_num_last(3) As Double
         Dim idx1, idx2 As Integer
-        Dim err_rog_file, kotae, result_char_num, kotae2, sonota_file, bunseki_csv_file, moji_list, out_dir As String
+        Dim err_log_file, kotae, result_char_num, kotae2, sonota_file, bunseki_csv_file, moji_list, out_dir As String
         Dim seikai_flg As Boolean
         Dim str_angle As Integer
         Dim blue_pen As New Pen(Color.Blue)
@@ -41,7 +40,6 @@ Partial Friend Class Form1
         Dim suuji_Font As New Font("ＭＳ ゴシック", 20)
 
         Dim truecsvfile1, truecsvfile2, hyouka_csv_file, truecsvfile3 As String
-        Dim r_ As Double
         Dim dy, sen_han As Integer
         Dim mark_sum(1500) As Boolean
         Dim msg_str As String
@@ -56,7 +54,7 @@ Partial Friend Class Form1
         moji_list = "123456789ABCDEFGHIJKLMNOPQRSTU"
         haiten_flg = RadioButton5.Checked
 
-        If flg99 = False Then
+        If draw_analysis = False Then
             RadioButton5.Checked = True
             RadioButton6.Checked = False
         End If
@@ -110,8 +108,6 @@ Partial Friend Class Form1
         Loop
 
         ver_id = 2
-        jissen_flg(0) = False
-        jissen_flg(1) = True
         dlgOpen.Multiselect = True
         dlgOpen.Filter = org_f_0
         dlgOpen.FileName = org_f_1
@@ -207,7 +203,6 @@ Partial Friend Class Form1
             pctSource.Refresh()
 
             ProgressBar1.Value = 0
-            first = False
             j = 1
             str_angle = get_angle_new(False)
             ' The sheet is rotated and re-measured until seichi_flg is set. By the fifth pass it
@@ -233,15 +228,15 @@ Partial Friend Class Form1
                         MsgBox("用紙の情報が正しく得られません。" + vbCrLf + "マークシートタイプは" + ComboBox3.Items.Item(ComboBox3.SelectedIndex) + " ですか?")
                     End If
                     If Strings.Right(RTrim(LTrim(Form3.Label1.Text)), 1) = "\" Then
-                        err_rog_file = Form3.Label1.Text + "err_log.csv"
+                        err_log_file = Form3.Label1.Text + "err_log.csv"
                     Else
-                        err_rog_file = Form3.Label1.Text + "\" + "err_log.csv"
+                        err_log_file = Form3.Label1.Text + "\" + "err_log.csv"
                     End If
                     err_log_flg = True
                     If Dir(Form3.Label1.Text, FileAttribute.Directory) = "" Then
                         MkDir(Form3.Label1.Text)
                     End If
-                    FileOpen(2, err_rog_file, OpenMode.Append)
+                    FileOpen(2, err_log_file, OpenMode.Append)
                     PrintLine(2, str_file + " が読み取れません")
                     FileClose(2)
                     GoTo Label_end
@@ -544,8 +539,7 @@ Partial Friend Class Form1
                         myFont.Dispose()
 
                     End If
-                    r_ = PictureBox1.Width / bmp.Width
-                    If flg99 Then
+                    If draw_analysis Then
                         l = groupe(k, 2) + 1
                         ' The line is placed by the row after the group's last row, but (l - 2)
                         ' keeps it in the last row's column block.
@@ -564,7 +558,6 @@ Partial Friend Class Form1
                         m_ = border_x(m_, 2) '右側３列目（採点欄）境界
                         retsu = m_
                         get_zahyou(retsu, n_)
-                        sen_w = Int(r_ * (0.5 + tate_haba / 4.5))
                         sen_x2 = moji_x + (x_zahyou - moji_x) * 0.9
                         '横線を引く
                         sen_han = Int(tate_haba / 12)
@@ -616,7 +609,7 @@ Partial Friend Class Form1
             Next
             PrintLine(2, "")
             FileClose(2)
-            If flg99 Then
+            If draw_analysis Then
                 ' 9898 comes back from get_angle_new together with the warning about noise along
                 ' the bottom edge.
                 If str_angle = 9898 Then
