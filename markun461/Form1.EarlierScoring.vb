@@ -3,12 +3,11 @@ Partial Class Form1
 
     ''' <summary>
     ''' Grades every page of the selected images against the key in ListBox1. Each page is
-    ''' appended to both CSV files and both result grids. flg99 also draws group bars, the total
+    ''' appended to both CSV files and both result grids. draw_analysis also draws group bars, the total
     ''' and the key overlay.
     ''' </summary>
-    Private Sub saiten(ByVal flg99 As Boolean)
+    Private Sub saiten(ByVal draw_analysis As Boolean)
         Dim bibm_flg As Boolean
-        Dim bairitu As Double
         Dim PP1 As Integer
         Dim rb5_moto As Boolean
         Dim xs As Single
@@ -16,27 +15,24 @@ Partial Class Form1
         Dim mark_moji As String
         Dim bibmf As Boolean
         Dim y1, y2, whole_answer, raw_answer As String
-        Dim esan_font, small_font, ko_font, large_font As Font
+        Dim esan_font, small_font, large_font As Font
         Dim moji As String
         Dim hyousu_yoko, hyousu_tate As Integer
-        Dim myEncoderParameters As System.Drawing.Imaging.EncoderParameters
         Dim ipic As Integer
-        Dim infilename, err_log, x_savefname, jpg_fname, err_fname, ret, ret2 As String
+        Dim infilename, result_csv, x_savefname, jpg_fname, err_fname, ret, ret2 As String
         Dim grade_font_size As Integer
-        Dim cnt, mm, frcntr, jj, syusei, xx, dy, m, kk, kk2, kakudo, m2 As Integer
+        Dim cnt, mm, frcntr, jj, syusei, xx, dy, m, kk, kk2, sen_han, m2 As Integer
         Dim kaito_sc(333), kaito_raw(333) As String
-        Dim futosa As Integer
         Dim answer As String
         Dim gara_r As Pen
         Dim sum_hidden() As Boolean
         Dim sss, hhh As Single
         Dim rimage As Image
         Dim all_count2 As Integer
-        Dim xy_ichi(2) As Boolean
         Dim kaito_fname As Integer
         Dim bepyo_kaito(333) As String
         Dim naname(3), settigi(3) As Double
-        Dim MM1, yy, ny, j, noy_len As Integer
+        Dim MM1, yy, ny, j, page_count As Integer
         Dim naname2 As Double
         Dim start_x, start_y As Single
         gara_r = New Pen(Color.Blue)
@@ -44,21 +40,18 @@ Partial Class Form1
         large_font = New Font("ＭＳ ゴシック", 75)
         esan_font = New Font("ＭＳ ゴシック", 50)
         small_font = New Font("ＭＳ ゴシック", 50)
-        ko_font = New Font("ＭＳ ゴシック", 30)
         '
         ReDim sum_hidden(333)
         '
-        myEncoderParameters = Nothing
-        myEncoderParameters = New System.Drawing.Imaging.EncoderParameters(2)
 
         On Error GoTo EEON
         ERROOO = 0
         mark_moji = "123456789ABCDEFGHIJK"
         rb5_moto = RadioButton5.Checked
 
-        ' Without flg99, RadioButton5 is forced so no circles or crosses are drawn on the
+        ' Without draw_analysis, RadioButton5 is forced so no circles or crosses are drawn on the
         ' sheet. The previous choice is restored on cancel and at the end.
-        If flg99 = False Then
+        If draw_analysis = False Then
             RadioButton5.Checked = True
             RadioButton6.Checked = False
         End If
@@ -82,11 +75,11 @@ Partial Class Form1
         ' free, e.g. 採点結果.csv, then N_採点結果.csv.
         Do
             If Microsoft.VisualBasic.Right(RTrim(LTrim(TextBox10.Text)), 1) = "\" Then
-                err_log = TextBox10.Text + ret
+                result_csv = TextBox10.Text + ret
             Else
-                err_log = TextBox10.Text + "\" + ret
+                result_csv = TextBox10.Text + "\" + ret
             End If
-            If Dir(err_log) = ret Then
+            If Dir(result_csv) = ret Then
                 ret = "N_" + ret
             Else
                 Exit Do
@@ -109,8 +102,6 @@ Partial Class Form1
         Loop
         '
         ERROOO = 2
-        xy_ichi(0) = False
-        xy_ichi(1) = True
         dlgOpen.Multiselect = True
         dlgOpen.Filter = org_f_0
         dlgOpen.FileName = org_f_1
@@ -656,10 +647,9 @@ Partial Class Form1
                     End If
                     '
 
-                    bairitu = PictureBox1.Width / bmp.Width
 
                     '-------------------------------------------------
-                    If flg99 = True Then
+                    If draw_analysis = True Then
                         kk = groupe(jj, 2) + 1
                         MM1 = Int((kk - 2) / (hyou_tate_su - 3))
                         kk2 = kk - (hyou_tate_su - 3) * MM1 + 2
@@ -678,13 +668,12 @@ Partial Class Form1
                         MM1 = border_x(MM1, 2)
                         xs = MM1
                         Call get_zahyou(xs, kk2)
-                        ' The bar is drawn as one-pixel lines from -kakudo to +kakudo, so it
-                        ' is 2 × kakudo + 1 pixels thick. It stops at 90% of the way to the
+                        ' The bar is drawn as one-pixel lines from -sen_han to +sen_han, so it
+                        ' is 2 × sen_han + 1 pixels thick. It stops at 90% of the way to the
                         ' right border.
-                        futosa = Int(bairitu * (0.5 + hyousu_tate / 4.5))
                         yy = start_x + (x_zahyou - start_x) * 0.9
-                        kakudo = Int(hyousu_tate / 12)
-                        For dy = -kakudo To kakudo
+                        sen_han = Int(hyousu_tate / 12)
+                        For dy = -sen_han To sen_han
                             ny = start_y + dy
                             G1.DrawLine(Pens.Blue, start_x, ny, yy, ny)
                         Next dy
@@ -711,11 +700,11 @@ Partial Class Form1
                 If Dir(texx, vbDirectory) = "" Then
                     MkDir(texx)
                 End If
-                FileOpen(1, err_log, OpenMode.Append)
+                FileOpen(1, result_csv, OpenMode.Append)
 
-                ' noy_len counts the pages written so far in this run, over all files. The points
+                ' page_count counts the pages written so far in this run, over all files. The points
                 ' header row is written only before the first of them.
-                If noy_len = 0 Then
+                If page_count = 0 Then
                     Print(1, " ,配点→,")
                     For j = 1 To groupe_count
                         Print(1, Str(groupe(j, 3)) + ",")
@@ -723,7 +712,7 @@ Partial Class Form1
                     Print(1, vbCrLf)
                 End If
 
-                Print(1, Str(noy_len + 1) + ",")
+                Print(1, Str(page_count + 1) + ",")
                 '
                 For j = 1 To groupe_count + 3
                     Print(1, kaito_sc(j) + ",")
@@ -742,7 +731,7 @@ Partial Class Form1
 
                 FileClose(2)
 
-                If flg99 = True Then
+                If draw_analysis = True Then
                     G1.DrawString(y1, small_font, Brushes.Red, x_zahyou, y_zahyou)
 
                     For jj = 0 To ListBox1.Items.Count - 1
@@ -923,7 +912,7 @@ Partial Class Form1
                     pctSource.Image.Save(jpg_fname, System.Drawing.Imaging.ImageFormat.Jpeg)
 
                 End If
-                noy_len = noy_len + 1
+                page_count = page_count + 1
             Next frcntr
             ' A page that get_angle could not measure may still be shown from the file.
             If pctSource.Image IsNot rimage Then rimage.Dispose()
@@ -933,14 +922,14 @@ Partial Class Form1
         Label28.Visible = False
         If RadioButton11.Checked = True Then
             answer = "指定したアンケート集計が終了しました。"
-            answer = answer + vbCrLf + vbCrLf + "採点/分析結果は、" + err_log + " および " + x_savefname + " に保存されました."
+            answer = answer + vbCrLf + vbCrLf + "採点/分析結果は、" + result_csv + " および " + x_savefname + " に保存されました."
             If err_log_flg = True Then
                 answer = answer + vbCrLf + vbCrLf + " ※※読み取れない用紙がありました。ファイル名を err_log.csv に記録しました。"
             End If
             MsgBox(answer, MsgBoxStyle.OkOnly, "集計終了")
         Else
             answer = "指定した答案の採点が終了しました。"
-            answer = answer + vbCrLf + vbCrLf + "採点/分析結果は、" + err_log + " および " + x_savefname + " に保存されました."
+            answer = answer + vbCrLf + vbCrLf + "採点/分析結果は、" + result_csv + " および " + x_savefname + " に保存されました."
             If err_log_flg = True Then
                 answer = answer + vbCrLf + vbCrLf + " ※※読み取れない用紙がありました。ファイル名を err_log.csv に記録しました。"
             End If
