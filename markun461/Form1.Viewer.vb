@@ -20,7 +20,7 @@ Partial Friend Class Form1
     Private paper_size_index As Integer
 
     Private Sub disp_result()
-        Dim last_index As Integer
+        Dim test As Integer
         Dim org_title As String
         Dim load_index As Integer = 0
         dlgOpen.Multiselect = True
@@ -37,15 +37,15 @@ Partial Friend Class Form1
         End If
         LinkLabel17.LinkColor = LinkLabel17.VisitedLinkColor
         Form2.ListBox1.Items.Clear()
-        last_index = dlgOpen.FileNames.Length - 1
-        ' A last_index of 9 means ten files: picking 15 lists files 0 to 9. The notice
+        test = dlgOpen.FileNames.Length - 1
+        ' test is the last index, so 9 means ten files: picking 15 lists files 0 to 9. The notice
         ' also appears when exactly ten are picked.
-        If last_index >= 9 And passformdispflg = False Then
-            last_index = 9
+        If test >= 9 And passformdispflg = False Then
+            test = 9
             MsgBox("試用版につき、表示ファイル数は10以下となります。", , "試用版告知")
         End If
         Dim i As Integer
-        For i = 0 To last_index
+        For i = 0 To test
             Form2.ListBox1.Items.Add(dlgOpen.FileNames(i))
         Next i
         Me.Enabled = False
