@@ -19,14 +19,11 @@ Partial Friend Class Form1
         'セルの位置を印する。
         Dim pen_ As New Pen(Color.Green)
         Dim x As Double, y As Double, j As Double
-        Dim k As Double, l As Double, m As Double, n As Double
+        Dim k As Double, m As Double, n As Double
         Dim wx As Integer, wy As Integer
         On Error GoTo ErrorHandler2
         Dim g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
-        Dim err_hosei As Integer
 
-        err_hosei = bmp.Width / PictureBox1.Width
-        err_hosei = 1
         ' The rectangle is 90% of the cell and starts 10% of the diagonal in from the cell corner.
         k = 0.9
         m = 1 - k
@@ -52,7 +49,6 @@ Partial Friend Class Form1
                 n = 3
             End If
         End If
-        l = n
         Select Case n
             Case 1
                 x = pos_x(cell_x) - (hyou_tate_su - cell_y) * vvx(1)
