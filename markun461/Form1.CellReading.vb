@@ -263,12 +263,9 @@ L1:
         Dim gx As Double, gy As Double
         Dim i As Double, j As Double, k As Double, m As Double, n As Double
         Dim scan_dx As Double, scan_dy As Double, scan_width As Double
-        Dim ima_cell_x As Double, ima_cell_y As Double
         Dim w(4) As Double
         Dim col As Double
         Dim scan_error As Double
-        ima_cell_x = cell_x
-        ima_cell_y = cell_y
 
         ' The bottom-right cell is reported as marked without sampling.
         If cell_x = hyou_yoko_su And cell_y = hyou_tate_su Then
@@ -313,7 +310,6 @@ L1:
                 k = 3
             End If
         End If
-        i = k
         'cell_xとcell_yに対して、xとyの値を求める。
         Select Case k
             Case 1
@@ -371,7 +367,6 @@ L1:
         ' 2 gives 20 × 20 = 400.
         w(1) = scan_width * scan_dy
 
-        mark_flg = mark_flg
         ' A cell counts as marked when the share of points that chk_cell_point reports True
         ' reaches TextBox5 percent. For example, 400 samples at 55 need 220. If the window rounds
         ' to zero width or height, w(1) is 0 and the cell always counts as marked.
