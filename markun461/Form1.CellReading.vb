@@ -264,8 +264,8 @@ L1:
         Dim i As Double, j As Double, k As Double, m As Double, n As Double
         Dim scan_dx As Double, scan_dy As Double, scan_width As Double
         Dim w(4) As Double
-        Dim col As Double
-        Dim scan_error As Double
+        Dim mark_percent As Double
+        Dim dark_count As Double
 
         ' The bottom-right cell is reported as marked without sampling.
         If cell_x = hyou_yoko_su And cell_y = hyou_tate_su Then
@@ -331,7 +331,7 @@ L1:
         gy = y + m * (uy + vy)
         x = x + n * (ux + vx)
         y = y + n * (uy + vy)
-        scan_error = 0
+        dark_count = 0
         scan_width = 1
         ' Steps grow only when the window is wider than scan_dx px; otherwise every pixel is
         ' sampled. A 40 px window with scan_dx 20 gives step 2.
@@ -353,13 +353,13 @@ L1:
             For i = y To gy Step scan_dy
                 'chk_cell_point(xが何列目,yが何行目)の順に渡す。
                 If chk_cell_point(j, i) = True Then
-                    scan_error = scan_error + 1
+                    dark_count = dark_count + 1
                 Else
                 End If
 
             Next
         Next
-        col = Val(TextBox5.Text)
+        mark_percent = Val(TextBox5.Text)
 
         scan_width = (gx - x) / scan_width
         scan_dy = (gy - y) / scan_dy
@@ -370,7 +370,7 @@ L1:
         ' A cell counts as marked when the share of points that chk_cell_point reports True
         ' reaches TextBox5 percent. For example, 400 samples at 55 need 220. If the window rounds
         ' to zero width or height, w(1) is 0 and the cell always counts as marked.
-        If 100 * scan_error >= w(1) * col Then
+        If 100 * dark_count >= w(1) * mark_percent Then
             cell_chk = True
             If mark_flg = True Then
                 ' Frame thickness is 1 + Int(image width / box width). For example, 3000 px shown
