@@ -584,7 +584,6 @@ ERR_H:
     End Sub
     Private Function rotate_() As Boolean
         'イメージを90度回転させる
-        Dim ua As Integer, ub As Integer
 
         ' Rotation invalidates the fitted lines and corners, so get_angle must run again before
         ' mark_cell or cell_chk.
