@@ -399,23 +399,23 @@ L1:
     Private Sub index_to_bmp()
         'もともと24bppのbitmapであれば、何もしない。もし、jpeg, gifがあればそれを
         'bitmapとする。
-        Dim imageDest As Image
+        Dim imageSrc As Image
         Dim bmp1 As Bitmap
         Dim pic As Graphics
         bmp1 = pctSource.Image
-        Dim bb As Boolean
-        Dim aa As System.Drawing.Imaging.PixelFormat
-        aa = bmp1.PixelFormat
-        bb = True
+        Dim needs_redraw As Boolean
+        Dim pixel_format As System.Drawing.Imaging.PixelFormat
+        pixel_format = bmp1.PixelFormat
+        needs_redraw = True
         ' Any format other than 24bpp RGB, indexed ones included, is redrawn into a new 24bpp
         ' bitmap of the same pixel size. Graphics.FromImage cannot draw on indexed formats.
-        If aa = System.Drawing.Imaging.PixelFormat.Format24bppRgb Then bb = False
-        If bb Then
-            imageDest = pctSource.Image
-            Dim rectF As New System.Drawing.RectangleF(0, 0, imageDest.Width, imageDest.Height)
-            Dim bmp2 As New Bitmap(imageDest.Width, imageDest.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        If pixel_format = System.Drawing.Imaging.PixelFormat.Format24bppRgb Then needs_redraw = False
+        If needs_redraw Then
+            imageSrc = pctSource.Image
+            Dim rectF As New System.Drawing.RectangleF(0, 0, imageSrc.Width, imageSrc.Height)
+            Dim bmp2 As New Bitmap(imageSrc.Width, imageSrc.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             pic = Graphics.FromImage(bmp2)
-            pic.DrawImage(imageDest, rectF)
+            pic.DrawImage(imageSrc, rectF)
             pic.Dispose()
             pctSource.Image = bmp2
             'pictureboxに表示
