@@ -24,8 +24,8 @@ Partial Friend Class Form1
         '     マーク表の解析①
         '==============================
         Dim i As Integer
-        Dim ii As Integer
-        Dim iii As Integer
+        Dim gyou_total As Integer
+        Dim sep_pos As Integer
 
         On Error GoTo errck
         GoTo no_errck
@@ -45,19 +45,19 @@ no_errck:
         End If
         ' Every frame contributes hyou_tate_su - 3 rows, so this is the number of chk_gyou calls
         ' needed to cover all frames.
-        ii = (hyou_tate_su - 3) * border_count
+        gyou_total = (hyou_tate_su - 3) * border_count
         ListBox1.Items.Clear()
         ListBox2.Items.Clear()
 
-        ProgressBar1.Maximum = ii
-        For i = 1 To ii
+        ProgressBar1.Maximum = gyou_total
+        For i = 1 To gyou_total
             Dim buf As String = chk_gyou(i, True) '１行分の読込
             ListBox1.Items.Add(buf)
             ListBox2.Items.Add(buf)
 
             ProgressBar1.Value = i
             If buf = "[終端]" Then      'マーク表の終わり
-                ProgressBar1.Value = ii
+                ProgressBar1.Value = gyou_total
                 Exit For
             End If
             ' chk_gyou has already shown why the row could not be read.
@@ -76,23 +76,23 @@ no_errck:
 ppp:
 
         ' Cuts everything up to the last path separator, leaving only the file name.
-        iii = InStr(fnam, IO.Path.DirectorySeparatorChar)
-        If iii > 0 Then
-            fnam = Mid(fnam, iii + 1)
+        sep_pos = InStr(fnam, IO.Path.DirectorySeparatorChar)
+        If sep_pos > 0 Then
+            fnam = Mid(fnam, sep_pos + 1)
             GoTo ppp
         End If
 
-        Dim uuu As String = ""
+        Dim prefix As String = ""
 uuu_ck:
 
         ' An underscore is prefixed until the name is free, so "(分析済み)a.jpg" becomes
         ' "_(分析済み)a.jpg". An earlier result is never overwritten.
-        If File.Exists(Form3.Label1.Text & "\" & uuu & "(分析済み)" & fnam) = True Then
-            uuu = uuu & "_"
+        If File.Exists(Form3.Label1.Text & "\" & prefix & "(分析済み)" & fnam) = True Then
+            prefix = prefix & "_"
             GoTo uuu_ck
         End If
 
-        fnam = Form3.Label1.Text & "\" & uuu & "(分析済み)" & fnam
+        fnam = Form3.Label1.Text & "\" & prefix & "(分析済み)" & fnam
         If Dir(Form3.Label1.Text, FileAttribute.Directory) = "" Then
             ' ディレクトリ作成
             Directory.CreateDirectory(Form3.Label1.Text)
