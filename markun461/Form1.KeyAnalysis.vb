@@ -219,7 +219,6 @@ Exit_:
         ' A dark pixel within 30 of the tint in hue, saturation and value is taken as printed
         ' background, not as a mark.
         If Math.Abs(color_h - cr) < 30 And Math.Abs(color_s - cs) < 30 And Math.Abs(color_v - cv) < 30 Then
-            gr = 255
             color_v = cv : color_h = cr : color_s = cs
             Exit Function
         End If
@@ -243,7 +242,6 @@ no_chk:
 
         'OpenFileDialog プロパティ設定
         dlgOpen.Multiselect = False
-        Dim fm As String() = New String(2) {}
 
         dlgOpen.Filter = org_f_0
         dlgOpen.FileName = org_f_1
@@ -344,7 +342,6 @@ no_chk:
         End If
 
         kmn = kmn - 3
-        y = y - 6
         ' --------------------------------
         '  読む行を求める
         ' --------------------------------
@@ -407,14 +404,12 @@ no_chk:
         brush = New SolidBrush(Color.Red)
         rate = Val(TextBox6.Text) / 100
 
-        i1 = PictureBox1.Height - 20 + 7
         ' The red marker sits at TextBox6 percent of the box width, so 50 marks the middle.
         i = PictureBox1.Width * rate
         g.DrawString(s1, sf, brush, i - 5, 24)
         g.DrawString(s2, sf2, System.Drawing.Brushes.Chocolate, i, 20)
 
         i1 = PictureBox1.Height - 15
-        i0 = i1 + 3
         i = PictureBox1.Width * rate
 
         g.DrawString("|", sf2, brush, i - 3, i1)
@@ -514,7 +509,6 @@ no_chk:
     Private Sub end_()
         ' 終了ボタン クリック
         Dim i As Integer
-        Dim system_data(3) As String
         On Error GoTo nnn
         markuninfo_file_set()
         i = MsgBox("プログラムを終了します。", vbOKCancel)
