@@ -327,30 +327,30 @@ no_chk:
         Dim e2 As Integer
         Dim gyou_no As Integer
         Dim gyou As String
-        Dim kmn As Integer
+        Dim gyou_su As Integer
         gyou = ""
         ' --------------------------------
         '  マークシート基本設定
         ' --------------------------------
 
-        kmn = hyou_tate_su
+        gyou_su = hyou_tate_su
         y = hyou_yoko_su
         ' Sheets outside 20 to 35 rows or 13 to 74 columns are refused before any cell is read.
-        If kmn < 20 Or kmn > 35 Or y < 13 Or y > 74 Then
+        If gyou_su < 20 Or gyou_su > 35 Or y < 13 Or y > 74 Then
             MsgBox("マークシートの設定が異常です。")
             Return "[初期設定異常]"
         End If
 
-        kmn = kmn - 3
+        gyou_su = gyou_su - 3
         ' --------------------------------
         '  読む行を求める
         ' --------------------------------
 
-        x = Int((tosi_no - 1) / kmn)
+        x = Int((tosi_no - 1) / gyou_su)
 
-        ' Sheet rows run from 3 to kmn + 2 in every frame. The first two rows and one more are
+        ' Sheet rows run from 3 to gyou_su + 2 in every frame. The first two rows and one more are
         ' left out of the count.
-        gyou_no = tosi_no - kmn * x + 2    '見掛け上の行　
+        gyou_no = tosi_no - gyou_su * x + 2    '見掛け上の行　
 
         x = x + 1         '実質上の行　
 
