@@ -664,10 +664,10 @@ ghj:
         Dim pi As Color
         Dim gr As Integer
         Dim msg As String
-        Dim i_max As Integer
-        Dim j_max As Integer
-        Dim ii_min As Integer
-        Dim jj_min As Integer
+        Dim x_min As Integer
+        Dim y_min As Integer
+        Dim x_max As Integer
+        Dim y_max As Integer
         Dim buf As DialogResult
         Dim g As System.Drawing.Graphics
 
@@ -702,10 +702,10 @@ ghj:
 
         ' Margins are percentages of the source size: TextBox3 left, TextBox1 top, TextBox4 right,
         ' TextBox2 bottom. At width 2000 with 5 and 5, only ii between 100 and 1900 is kept.
-        i_max = org_bmp.Width * Val(TextBox3.Text) / 100
-        j_max = org_bmp.Height * Val(TextBox1.Text) / 100
-        ii_min = org_bmp.Width * (1 - Val(TextBox4.Text) / 100)
-        jj_min = org_bmp.Height * (1 - Val(TextBox2.Text) / 100)
+        x_min = org_bmp.Width * Val(TextBox3.Text) / 100
+        y_min = org_bmp.Height * Val(TextBox1.Text) / 100
+        x_max = org_bmp.Width * (1 - Val(TextBox4.Text) / 100)
+        y_max = org_bmp.Height * (1 - Val(TextBox2.Text) / 100)
 
         ' The centre of rotation is taken from bmp, not from org_bmp.
         nx = bmp.Width / 2
@@ -729,7 +729,7 @@ ghj:
                     Continue For
 
                 End If
-                If ii > i_max And ii < ii_min And jj > j_max And jj < jj_min Then
+                If ii > x_min And ii < x_max And jj > y_min And jj < y_max Then
                     pi = org_bmp.GetPixel(Int(i), Int(j))
                 Else
                     pi = Color.White
