@@ -32,7 +32,6 @@ Partial Class Form1
     End Sub
 
     Private Sub LinkLabel19_LinkClicked_1(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel19.LinkClicked
-        Dim allnumbers As String = "123456789ABCDEFGHIJKLMNOPQRSTU"
 
         ' Form1 is minimized so Form5 comes to the front. Form5's radio choice follows
         ' RadioButton11.
@@ -587,7 +586,6 @@ L2:
 
         Dim nn(hyou_yoko_su + 1) As Integer
         Dim mark_or_not(hyou_yoko_su + 1) As Integer
-        Dim vv As Double
         Dim k2, w1, w2 As Double
         Dim a1, a2, d1, d2 As Double
         Dim n_w As Integer
@@ -623,8 +621,6 @@ L2:
         ListBox8.Items.Clear()
         get_pos_cnt = get_pos_cnt + 1
 
-        vv = 0
-
         work_count = 0
         ' This probe sits about a third of a cell left of corner 2, outside the sheet. Ink there
         ' would make the bar search start inside noise, so the search is abandoned.
@@ -647,7 +643,6 @@ L2:
             Return -1
         End If
 
-        vv = 0
         sum = 0
 
         Do
@@ -773,7 +768,6 @@ L2:
 
                 border_count = 0
 
-                k2 = id_keta + 2
                 work_count = 0
 
                 ' Each covered cell alternately opens a new border (slot 1) or closes it (slot 2).
