@@ -606,12 +606,12 @@ L2:
         d2 = (corner_y(2) - corner_y(1)) / hyou_tate_su
         t_lx = (corner_x(3) - corner_x(2)) / hyou_yoko_su
 
-        Dim g_denominator As Double
+        Dim dark_threshold As Double
 
         ' A pixel's darkness is 765 - (R+G+B): 0 for white, 765 for black. A column of d2 samples
         ' counts as marked when its sum exceeds d2*255, an average darkness of one third. With d2
         ' = 20 the threshold is 5100.
-        g_denominator = d2 * 255
+        dark_threshold = d2 * 255
 
 
         On Error GoTo L1
@@ -638,7 +638,7 @@ L2:
             i_b = s_color.B
             sum += 765 - (i_r + i_g + i_b)
         Next
-        If sum > g_denominator Then
+        If sum > dark_threshold Then
             MsgBox("左下欄外にノイズがあります。")
             Return -1
         End If
@@ -648,7 +648,7 @@ L2:
         Do
             ' Advance one pixel at a time until a dark column starts a bar or the scan passes a
             ' third of a cell beyond corner 3.
-            Do While sum <= g_denominator And a1 < corner_x(3) + t_lx / 3
+            Do While sum <= dark_threshold And a1 < corner_x(3) + t_lx / 3
                 a1 = a1 + 1
                 t_ax = a1 - corner_x(2)
                 t_ay = t_ax * uuy(2) / t_lx + corner_y(2) + 1
@@ -669,7 +669,7 @@ L2:
 
             w1 = a1
 
-            Do While sum > g_denominator And a1 < corner_x(3) + t_lx / 3
+            Do While sum > dark_threshold And a1 < corner_x(3) + t_lx / 3
 
                 a1 = a1 + 1
                 t_ax = a1 - corner_x(2)
@@ -686,7 +686,7 @@ L2:
                 Next
             Loop
 
-            If (a1 >= corner_x(3)) And (sum > g_denominator) Then
+            If (a1 >= corner_x(3)) And (sum > dark_threshold) Then
                 MsgBox("左下欄外にノイズがあります。")
                 Exit Do
             End If
