@@ -32,7 +32,6 @@ Partial Class Form1
     End Sub
 
     Private Sub LinkLabel19_LinkClicked_1(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel19.LinkClicked
-        Dim allnumbers As String = "123456789ABCDEFGHIJKLMNOPQRSTU"
 
         ' Form1 is minimized so Form5 comes to the front. Form5's radio choice follows
         ' RadioButton11.
@@ -587,7 +586,6 @@ L2:
 
         Dim nn(hyou_yoko_su + 1) As Integer
         Dim mark_or_not(hyou_yoko_su + 1) As Integer
-        Dim vv As Double
         Dim k2, w1, w2 As Double
         Dim a1, a2, d1, d2 As Double
         Dim n_w As Integer
@@ -608,12 +606,12 @@ L2:
         d2 = (corner_y(2) - corner_y(1)) / hyou_tate_su
         t_lx = (corner_x(3) - corner_x(2)) / hyou_yoko_su
 
-        Dim g_denominator As Double
+        Dim dark_threshold As Double
 
         ' A pixel's darkness is 765 - (R+G+B): 0 for white, 765 for black. A column of d2 samples
         ' counts as marked when its sum exceeds d2*255, an average darkness of one third. With d2
         ' = 20 the threshold is 5100.
-        g_denominator = d2 * 255
+        dark_threshold = d2 * 255
 
 
         On Error GoTo L1
@@ -622,8 +620,6 @@ L2:
         ListBox5.Items.Clear()
         ListBox8.Items.Clear()
         get_pos_cnt = get_pos_cnt + 1
-
-        vv = 0
 
         work_count = 0
         ' This probe sits about a third of a cell left of corner 2, outside the sheet. Ink there
@@ -642,18 +638,17 @@ L2:
             i_b = s_color.B
             sum += 765 - (i_r + i_g + i_b)
         Next
-        If sum > g_denominator Then
+        If sum > dark_threshold Then
             MsgBox("左下欄外にノイズがあります。")
             Return -1
         End If
 
-        vv = 0
         sum = 0
 
         Do
             ' Advance one pixel at a time until a dark column starts a bar or the scan passes a
             ' third of a cell beyond corner 3.
-            Do While sum <= g_denominator And a1 < corner_x(3) + t_lx / 3
+            Do While sum <= dark_threshold And a1 < corner_x(3) + t_lx / 3
                 a1 = a1 + 1
                 t_ax = a1 - corner_x(2)
                 t_ay = t_ax * uuy(2) / t_lx + corner_y(2) + 1
@@ -674,7 +669,7 @@ L2:
 
             w1 = a1
 
-            Do While sum > g_denominator And a1 < corner_x(3) + t_lx / 3
+            Do While sum > dark_threshold And a1 < corner_x(3) + t_lx / 3
 
                 a1 = a1 + 1
                 t_ax = a1 - corner_x(2)
@@ -691,7 +686,7 @@ L2:
                 Next
             Loop
 
-            If (a1 >= corner_x(3)) And (sum > g_denominator) Then
+            If (a1 >= corner_x(3)) And (sum > dark_threshold) Then
                 MsgBox("左下欄外にノイズがあります。")
                 Exit Do
             End If
@@ -773,7 +768,6 @@ L2:
 
                 border_count = 0
 
-                k2 = id_keta + 2
                 work_count = 0
 
                 ' Each covered cell alternately opens a new border (slot 1) or closes it (slot 2).

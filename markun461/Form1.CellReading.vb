@@ -19,14 +19,11 @@ Partial Friend Class Form1
         'セルの位置を印する。
         Dim pen_ As New Pen(Color.Green)
         Dim x As Double, y As Double, j As Double
-        Dim k As Double, l As Double, m As Double, n As Double
+        Dim k As Double, m As Double, n As Double
         Dim wx As Integer, wy As Integer
         On Error GoTo ErrorHandler2
         Dim g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
-        Dim err_hosei As Integer
 
-        err_hosei = bmp.Width / PictureBox1.Width
-        err_hosei = 1
         ' The rectangle is 90% of the cell and starts 10% of the diagonal in from the cell corner.
         k = 0.9
         m = 1 - k
@@ -52,7 +49,6 @@ Partial Friend Class Form1
                 n = 3
             End If
         End If
-        l = n
         Select Case n
             Case 1
                 x = pos_x(cell_x) - (hyou_tate_su - cell_y) * vvx(1)
@@ -267,12 +263,9 @@ L1:
         Dim gx As Double, gy As Double
         Dim i As Double, j As Double, k As Double, m As Double, n As Double
         Dim scan_dx As Double, scan_dy As Double, scan_width As Double
-        Dim ima_cell_x As Double, ima_cell_y As Double
         Dim w(4) As Double
-        Dim col As Double
-        Dim scan_error As Double
-        ima_cell_x = cell_x
-        ima_cell_y = cell_y
+        Dim mark_percent As Double
+        Dim dark_count As Double
 
         ' The bottom-right cell is reported as marked without sampling.
         If cell_x = hyou_yoko_su And cell_y = hyou_tate_su Then
@@ -317,7 +310,6 @@ L1:
                 k = 3
             End If
         End If
-        i = k
         'cell_xとcell_yに対して、xとyの値を求める。
         Select Case k
             Case 1
@@ -339,7 +331,7 @@ L1:
         gy = y + m * (uy + vy)
         x = x + n * (ux + vx)
         y = y + n * (uy + vy)
-        scan_error = 0
+        dark_count = 0
         scan_width = 1
         ' Steps grow only when the window is wider than scan_dx px; otherwise every pixel is
         ' sampled. A 40 px window with scan_dx 20 gives step 2.
@@ -361,13 +353,13 @@ L1:
             For i = y To gy Step scan_dy
                 'chk_cell_point(xが何列目,yが何行目)の順に渡す。
                 If chk_cell_point(j, i) = True Then
-                    scan_error = scan_error + 1
+                    dark_count = dark_count + 1
                 Else
                 End If
 
             Next
         Next
-        col = Val(TextBox5.Text)
+        mark_percent = Val(TextBox5.Text)
 
         scan_width = (gx - x) / scan_width
         scan_dy = (gy - y) / scan_dy
@@ -375,11 +367,10 @@ L1:
         ' 2 gives 20 × 20 = 400.
         w(1) = scan_width * scan_dy
 
-        mark_flg = mark_flg
         ' A cell counts as marked when the share of points that chk_cell_point reports True
         ' reaches TextBox5 percent. For example, 400 samples at 55 need 220. If the window rounds
         ' to zero width or height, w(1) is 0 and the cell always counts as marked.
-        If 100 * scan_error >= w(1) * col Then
+        If 100 * dark_count >= w(1) * mark_percent Then
             cell_chk = True
             If mark_flg = True Then
                 ' Frame thickness is 1 + Int(image width / box width). For example, 3000 px shown
@@ -408,23 +399,23 @@ L1:
     Private Sub index_to_bmp()
         'もともと24bppのbitmapであれば、何もしない。もし、jpeg, gifがあればそれを
         'bitmapとする。
-        Dim imageDest As Image
+        Dim imageSrc As Image
         Dim bmp1 As Bitmap
         Dim pic As Graphics
         bmp1 = pctSource.Image
-        Dim bb As Boolean
-        Dim aa As System.Drawing.Imaging.PixelFormat
-        aa = bmp1.PixelFormat
-        bb = True
+        Dim needs_redraw As Boolean
+        Dim pixel_format As System.Drawing.Imaging.PixelFormat
+        pixel_format = bmp1.PixelFormat
+        needs_redraw = True
         ' Any format other than 24bpp RGB, indexed ones included, is redrawn into a new 24bpp
         ' bitmap of the same pixel size. Graphics.FromImage cannot draw on indexed formats.
-        If aa = System.Drawing.Imaging.PixelFormat.Format24bppRgb Then bb = False
-        If bb Then
-            imageDest = pctSource.Image
-            Dim rectF As New System.Drawing.RectangleF(0, 0, imageDest.Width, imageDest.Height)
-            Dim bmp2 As New Bitmap(imageDest.Width, imageDest.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        If pixel_format = System.Drawing.Imaging.PixelFormat.Format24bppRgb Then needs_redraw = False
+        If needs_redraw Then
+            imageSrc = pctSource.Image
+            Dim rectF As New System.Drawing.RectangleF(0, 0, imageSrc.Width, imageSrc.Height)
+            Dim bmp2 As New Bitmap(imageSrc.Width, imageSrc.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             pic = Graphics.FromImage(bmp2)
-            pic.DrawImage(imageDest, rectF)
+            pic.DrawImage(imageSrc, rectF)
             pic.Dispose()
             pctSource.Image = bmp2
             'pictureboxに表示
@@ -593,7 +584,6 @@ ERR_H:
     End Sub
     Private Function rotate_() As Boolean
         'イメージを90度回転させる
-        Dim ua As Integer, ub As Integer
 
         ' Rotation invalidates the fitted lines and corners, so get_angle must run again before
         ' mark_cell or cell_chk.

@@ -24,8 +24,8 @@ Partial Friend Class Form1
         '     マーク表の解析①
         '==============================
         Dim i As Integer
-        Dim ii As Integer
-        Dim iii As Integer
+        Dim gyou_total As Integer
+        Dim sep_pos As Integer
 
         On Error GoTo errck
         GoTo no_errck
@@ -45,19 +45,19 @@ no_errck:
         End If
         ' Every frame contributes hyou_tate_su - 3 rows, so this is the number of chk_gyou calls
         ' needed to cover all frames.
-        ii = (hyou_tate_su - 3) * border_count
+        gyou_total = (hyou_tate_su - 3) * border_count
         ListBox1.Items.Clear()
         ListBox2.Items.Clear()
 
-        ProgressBar1.Maximum = ii
-        For i = 1 To ii
+        ProgressBar1.Maximum = gyou_total
+        For i = 1 To gyou_total
             Dim buf As String = chk_gyou(i, True) '１行分の読込
             ListBox1.Items.Add(buf)
             ListBox2.Items.Add(buf)
 
             ProgressBar1.Value = i
             If buf = "[終端]" Then      'マーク表の終わり
-                ProgressBar1.Value = ii
+                ProgressBar1.Value = gyou_total
                 Exit For
             End If
             ' chk_gyou has already shown why the row could not be read.
@@ -76,23 +76,23 @@ no_errck:
 ppp:
 
         ' Cuts everything up to the last path separator, leaving only the file name.
-        iii = InStr(fnam, IO.Path.DirectorySeparatorChar)
-        If iii > 0 Then
-            fnam = Mid(fnam, iii + 1)
+        sep_pos = InStr(fnam, IO.Path.DirectorySeparatorChar)
+        If sep_pos > 0 Then
+            fnam = Mid(fnam, sep_pos + 1)
             GoTo ppp
         End If
 
-        Dim uuu As String = ""
+        Dim prefix As String = ""
 uuu_ck:
 
         ' An underscore is prefixed until the name is free, so "(分析済み)a.jpg" becomes
         ' "_(分析済み)a.jpg". An earlier result is never overwritten.
-        If File.Exists(Form3.Label1.Text & "\" & uuu & "(分析済み)" & fnam) = True Then
-            uuu = uuu & "_"
+        If File.Exists(Form3.Label1.Text & "\" & prefix & "(分析済み)" & fnam) = True Then
+            prefix = prefix & "_"
             GoTo uuu_ck
         End If
 
-        fnam = Form3.Label1.Text & "\" & uuu & "(分析済み)" & fnam
+        fnam = Form3.Label1.Text & "\" & prefix & "(分析済み)" & fnam
         If Dir(Form3.Label1.Text, FileAttribute.Directory) = "" Then
             ' ディレクトリ作成
             Directory.CreateDirectory(Form3.Label1.Text)
@@ -219,7 +219,6 @@ Exit_:
         ' A dark pixel within 30 of the tint in hue, saturation and value is taken as printed
         ' background, not as a mark.
         If Math.Abs(color_h - cr) < 30 And Math.Abs(color_s - cs) < 30 And Math.Abs(color_v - cv) < 30 Then
-            gr = 255
             color_v = cv : color_h = cr : color_s = cs
             Exit Function
         End If
@@ -243,7 +242,6 @@ no_chk:
 
         'OpenFileDialog プロパティ設定
         dlgOpen.Multiselect = False
-        Dim fm As String() = New String(2) {}
 
         dlgOpen.Filter = org_f_0
         dlgOpen.FileName = org_f_1
@@ -329,31 +327,30 @@ no_chk:
         Dim e2 As Integer
         Dim gyou_no As Integer
         Dim gyou As String
-        Dim kmn As Integer
+        Dim gyou_su As Integer
         gyou = ""
         ' --------------------------------
         '  マークシート基本設定
         ' --------------------------------
 
-        kmn = hyou_tate_su
+        gyou_su = hyou_tate_su
         y = hyou_yoko_su
         ' Sheets outside 20 to 35 rows or 13 to 74 columns are refused before any cell is read.
-        If kmn < 20 Or kmn > 35 Or y < 13 Or y > 74 Then
+        If gyou_su < 20 Or gyou_su > 35 Or y < 13 Or y > 74 Then
             MsgBox("マークシートの設定が異常です。")
             Return "[初期設定異常]"
         End If
 
-        kmn = kmn - 3
-        y = y - 6
+        gyou_su = gyou_su - 3
         ' --------------------------------
         '  読む行を求める
         ' --------------------------------
 
-        x = Int((tosi_no - 1) / kmn)
+        x = Int((tosi_no - 1) / gyou_su)
 
-        ' Sheet rows run from 3 to kmn + 2 in every frame. The first two rows and one more are
+        ' Sheet rows run from 3 to gyou_su + 2 in every frame. The first two rows and one more are
         ' left out of the count.
-        gyou_no = tosi_no - kmn * x + 2    '見掛け上の行　
+        gyou_no = tosi_no - gyou_su * x + 2    '見掛け上の行　
 
         x = x + 1         '実質上の行　
 
@@ -407,14 +404,12 @@ no_chk:
         brush = New SolidBrush(Color.Red)
         rate = Val(TextBox6.Text) / 100
 
-        i1 = PictureBox1.Height - 20 + 7
         ' The red marker sits at TextBox6 percent of the box width, so 50 marks the middle.
         i = PictureBox1.Width * rate
         g.DrawString(s1, sf, brush, i - 5, 24)
         g.DrawString(s2, sf2, System.Drawing.Brushes.Chocolate, i, 20)
 
         i1 = PictureBox1.Height - 15
-        i0 = i1 + 3
         i = PictureBox1.Width * rate
 
         g.DrawString("|", sf2, brush, i - 3, i1)
@@ -514,7 +509,6 @@ no_chk:
     Private Sub end_()
         ' 終了ボタン クリック
         Dim i As Integer
-        Dim system_data(3) As String
         On Error GoTo nnn
         markuninfo_file_set()
         i = MsgBox("プログラムを終了します。", vbOKCancel)
@@ -670,10 +664,10 @@ ghj:
         Dim pi As Color
         Dim gr As Integer
         Dim msg As String
-        Dim i_max As Integer
-        Dim j_max As Integer
-        Dim ii_min As Integer
-        Dim jj_min As Integer
+        Dim x_min As Integer
+        Dim y_min As Integer
+        Dim x_max As Integer
+        Dim y_max As Integer
         Dim buf As DialogResult
         Dim g As System.Drawing.Graphics
 
@@ -708,10 +702,10 @@ ghj:
 
         ' Margins are percentages of the source size: TextBox3 left, TextBox1 top, TextBox4 right,
         ' TextBox2 bottom. At width 2000 with 5 and 5, only ii between 100 and 1900 is kept.
-        i_max = org_bmp.Width * Val(TextBox3.Text) / 100
-        j_max = org_bmp.Height * Val(TextBox1.Text) / 100
-        ii_min = org_bmp.Width * (1 - Val(TextBox4.Text) / 100)
-        jj_min = org_bmp.Height * (1 - Val(TextBox2.Text) / 100)
+        x_min = org_bmp.Width * Val(TextBox3.Text) / 100
+        y_min = org_bmp.Height * Val(TextBox1.Text) / 100
+        x_max = org_bmp.Width * (1 - Val(TextBox4.Text) / 100)
+        y_max = org_bmp.Height * (1 - Val(TextBox2.Text) / 100)
 
         ' The centre of rotation is taken from bmp, not from org_bmp.
         nx = bmp.Width / 2
@@ -735,7 +729,7 @@ ghj:
                     Continue For
 
                 End If
-                If ii > i_max And ii < ii_min And jj > j_max And jj < jj_min Then
+                If ii > x_min And ii < x_max And jj > y_min And jj < y_max Then
                     pi = org_bmp.GetPixel(Int(i), Int(j))
                 Else
                     pi = Color.White
