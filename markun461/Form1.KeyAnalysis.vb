@@ -73,23 +73,23 @@ no_errck:
         Next i
 
         fnam = seikaifilenam
-ppp:
+cut_folder:
 
         ' Cuts everything up to the last path separator, leaving only the file name.
         sep_pos = InStr(fnam, IO.Path.DirectorySeparatorChar)
         If sep_pos > 0 Then
             fnam = Mid(fnam, sep_pos + 1)
-            GoTo ppp
+            GoTo cut_folder
         End If
 
         Dim prefix As String = ""
-uuu_ck:
+find_free_name:
 
         ' An underscore is prefixed until the name is free, so "(分析済み)a.jpg" becomes
         ' "_(分析済み)a.jpg". An earlier result is never overwritten.
         If File.Exists(Form3.Label1.Text & "\" & prefix & "(分析済み)" & fnam) = True Then
             prefix = prefix & "_"
-            GoTo uuu_ck
+            GoTo find_free_name
         End If
 
         fnam = Form3.Label1.Text & "\" & prefix & "(分析済み)" & fnam
@@ -509,7 +509,7 @@ no_chk:
     Private Sub end_()
         ' 終了ボタン クリック
         Dim i As Integer
-        On Error GoTo nnn
+        On Error GoTo del_result_done
         markuninfo_file_set()
         i = MsgBox("プログラムを終了します。", vbOKCancel)
         If i = vbCancel Then Exit Sub
@@ -518,26 +518,26 @@ no_chk:
         ' 分析結果保存場所 = Form3.Label1.Text
         ' --------------------------------------------
         del_result_dir()
-        GoTo nnn
+        GoTo del_result_done
 ' A failure while deleting the result folder skips to removing the temporary file, so the program
 ' still closes.
-errrr:
-        Resume nnn_
-nnn:
-        On Error GoTo errrr
+del_result_error:
+        Resume del_temp_file
+del_result_done:
+        On Error GoTo del_result_error
 
 
-nnn_:
+del_temp_file:
         If kaitou_org_tmp > "" Then
-            On Error GoTo ttt
+            On Error GoTo del_temp_error
             ' The temporary file is deleted only when its name is exactly kaitou_org_tmp.jpg.
             If Dir(kaitou_org_tmp, vbNormal) = "kaitou_org_tmp.jpg" Then Kill(kaitou_org_tmp)
 
         End If
-        GoTo ttt_
-ttt:
-        Resume ttt_
-ttt_:
+        GoTo close_form
+del_temp_error:
+        Resume close_form
+close_form:
         ' End stops the whole process after the form closes.
         Me.Close()
         End
@@ -628,16 +628,16 @@ ttt_:
 
         End If
 
-        GoTo ghj
-ppo:
+        GoTo load_template
+template_error:
         MsgBox("指定したファイルがないか他のプログラムで使用中のため、開くことができません。")
         On Error GoTo 0
         Exit Sub
 
-ghj:
+load_template:
 
         ' 選択した項目により読込み
-        On Error GoTo ppo
+        On Error GoTo template_error
         pctSource.Image = Drawing.Image.FromFile(Application.StartupPath & fn(i))
         On Error GoTo 0
 

@@ -14,7 +14,7 @@ Partial Friend Class Form1
     ''' CSV, adds a row to both grids, and when draw_analysis is True draws the analysis overlay.
     ''' RadioButton5/6 are always restored to their state on entry.
     ''' </summary>
-    Private Sub saiten_2(ByVal draw_analysis As Boolean)   '99は分析結果画像を作成するかどうか
+    Private Sub saiten_2(ByVal draw_analysis As Boolean)   '分析結果画像を作成するかどうか
         Dim temp, i, j, l, k, pos, su, m_, n_, sen_x2, sen_y, kakko_x, gyou2, gyounum, moji_size, bai As Integer
         Dim result_char(1500) As String
         Dim result_mark(1500) As String
