@@ -179,7 +179,7 @@ L0:
         Else
             pctSource.Image = System.Drawing.Image.FromFile(dlgOpen.FileName)
             index_to_bmp()
-            filesize(dlgOpen.FileName)
+            shrink_image(dlgOpen.FileName)
             PictureBox2.Image = pctSource.Image
             PictureBox2.Refresh()
         End If

@@ -14,7 +14,7 @@ Partial Class Form1
         Dim ERROOO As Integer
         Dim mark_moji As String
         Dim bibmf As Boolean
-        Dim y1, y2, whole_answer, raw_answer As String
+        Dim y1, y2, mark_chars, raw_answer As String
         Dim esan_font, small_font, large_font As Font
         Dim moji As String
         Dim hyousu_yoko, hyousu_tate As Integer
@@ -29,7 +29,7 @@ Partial Class Form1
         Dim sss, hhh As Single
         Dim rimage As Image
         Dim all_count2 As Integer
-        Dim kaito_fname As Integer
+        Dim group_points As Integer
         Dim bepyo_kaito(333) As String
         Dim naname(3), settigi(3) As Double
         Dim MM1, yy, ny, j, page_count As Integer
@@ -191,7 +191,7 @@ Partial Class Form1
                 get_angle_flg = False
                 draw_lbl_flg = False
                 index_to_bmp()
-                filesize(infilename)
+                shrink_image(infilename)
 
                 ProgressBar1.Value = 0
 
@@ -351,17 +351,17 @@ Partial Class Form1
                             Else
                                 answer = "×"
                             End If
-                            whole_answer = ""
+                            mark_chars = ""
                             If jj < (Form5.DataGridView2.ColumnCount - 1) Then
-                                whole_answer = Form5.DataGridView2.Item(jj + 1, 0).Value
-                                whole_answer = RTrim(LTrim(whole_answer))
+                                mark_chars = Form5.DataGridView2.Item(jj + 1, 0).Value
+                                mark_chars = RTrim(LTrim(mark_chars))
                             End If
-                            If Len(whole_answer) < 20 Then
-                                If Len(whole_answer) = 0 Then
-                                    whole_answer = "123456789ABCDEFGHIJK"
+                            If Len(mark_chars) < 20 Then
+                                If Len(mark_chars) = 0 Then
+                                    mark_chars = "123456789ABCDEFGHIJK"
                                 Else
-                                    whole_answer = whole_answer + "                   "
-                                    whole_answer = whole_answer.Substring(0, 20)
+                                    mark_chars = mark_chars + "                   "
+                                    mark_chars = mark_chars.Substring(0, 20)
                                 End If
                             End If
 
@@ -370,10 +370,10 @@ Partial Class Form1
                             ' contains a mark ("1") are added.
                             If kk > groupe(jj, 1) Then
                                 If InStr(ListBox1.Items(kk - 1), "1") > 0 Then
-                                    raw_answer = raw_answer + "･" + dmcnv(y1, whole_answer)
+                                    raw_answer = raw_answer + "･" + dmcnv(y1, mark_chars)
                                 End If
                             Else
-                                raw_answer = dmcnv(y1, whole_answer)
+                                raw_answer = dmcnv(y1, mark_chars)
                             End If
 
                             If answer = "×" Then
@@ -387,17 +387,17 @@ Partial Class Form1
                             Else
                                 answer = "×"
                             End If
-                            whole_answer = ""
+                            mark_chars = ""
                             If jj < (Form5.DataGridView2.ColumnCount - 1) Then
-                                whole_answer = Form5.DataGridView2.Item(jj + 1, 0).Value
-                                whole_answer = RTrim(LTrim(whole_answer))
+                                mark_chars = Form5.DataGridView2.Item(jj + 1, 0).Value
+                                mark_chars = RTrim(LTrim(mark_chars))
                             End If
-                            If Len(whole_answer) < 20 Then
-                                If Len(whole_answer) = 0 Then
-                                    whole_answer = "123456789ABCDEFGHIJK"
+                            If Len(mark_chars) < 20 Then
+                                If Len(mark_chars) = 0 Then
+                                    mark_chars = "123456789ABCDEFGHIJK"
                                 Else
-                                    whole_answer = whole_answer + "                   "
-                                    whole_answer = whole_answer.Substring(0, 20)
+                                    mark_chars = mark_chars + "                   "
+                                    mark_chars = mark_chars.Substring(0, 20)
                                 End If
                             End If
 
@@ -405,10 +405,10 @@ Partial Class Form1
 
                             If kk > groupe(jj, 1) Then
                                 If InStr(ListBox1.Items(kk - 1), "1") > 0 Then
-                                    raw_answer = raw_answer + "･" + dmcnv(y1, whole_answer)
+                                    raw_answer = raw_answer + "･" + dmcnv(y1, mark_chars)
                                 End If
                             Else
-                                raw_answer = dmcnv(y1, whole_answer)
+                                raw_answer = dmcnv(y1, mark_chars)
                             End If
                         End If
 
@@ -547,7 +547,7 @@ Partial Class Form1
 
                 sss = 0
                 hhh = 0
-                kaito_fname = 0
+                group_points = 0
 
                 On Error GoTo EEON
 
@@ -555,33 +555,33 @@ Partial Class Form1
                     ERROOO = 20000 + jj
 
                     PP1 = 1
-                    kaito_fname = groupe(jj, 3)
-                    If kaito_fname <= 0 Then Continue For
-                    If kaito_fname >= 10000 Then
+                    group_points = groupe(jj, 3)
+                    If group_points <= 0 Then Continue For
+                    If group_points >= 10000 Then
                         ' The third column of groupe carries both the points and the scoring
                         ' scheme. Below 10000 it is plain points. 10000 to 19999 is a pair of
                         ' rows worth up to twice the points. 20000 to 21999 is a pair worth
                         ' the points once. 22000 to 23999 is a triple worth up to three times.
                         ' 24000 and above is a triple worth the points once. For example,
                         ' 22004 gives 4 points with PP1 = 3, so hhh grows by 12.
-                        If kaito_fname >= 24000 Then
-                            kaito_fname = kaito_fname - 24000
-                        ElseIf kaito_fname >= 22000 Then
-                            kaito_fname = kaito_fname - 22000
+                        If group_points >= 24000 Then
+                            group_points = group_points - 24000
+                        ElseIf group_points >= 22000 Then
+                            group_points = group_points - 22000
                             PP1 = 3
                         Else
-                            If kaito_fname >= 20000 Then
-                                kaito_fname = kaito_fname - 20000
+                            If group_points >= 20000 Then
+                                group_points = group_points - 20000
 
                             Else
-                                kaito_fname = kaito_fname - 10000
+                                group_points = group_points - 10000
                                 PP1 = 2
                             End If
                         End If
                     End If
                     ' hhh is the maximum reachable total. sss adds the points once per drawn
                     ' circle.
-                    hhh = hhh + kaito_fname * PP1
+                    hhh = hhh + group_points * PP1
                     kk = groupe(jj, 1)
                     ' Converts a key row number into a grid row and a column block. With
                     ' hyou_tate_su = 53 there are 50 rows per block, and row 75 gives block 2,
@@ -600,7 +600,7 @@ Partial Class Form1
                     y_zahyou = y_zahyou - hyousu_tate * 0.1
                     answer = RTrim(LTrim(kaito_sc(jj + 1)))
                     If answer = "○" Then
-                        sss = sss + kaito_fname
+                        sss = sss + group_points
                         If RadioButton6.Checked Then
                             G1.DrawString(answer, esan_font, Brushes.Red, x_zahyou, y_zahyou)
                         End If
@@ -613,14 +613,14 @@ Partial Class Form1
                             G1.DrawString("○", esan_font, Brushes.Red, x_zahyou, y_zahyou)
                             G1.DrawString("○", esan_font, Brushes.Red, x_zahyou, y_zahyou + hyousu_tate)
                         End If
-                        sss = sss + kaito_fname * 2
+                        sss = sss + group_points * 2
                     Else
                         If RadioButton6.Checked Then
                             G1.DrawString("○", esan_font, Brushes.Red, x_zahyou, y_zahyou)
                             G1.DrawString("○", esan_font, Brushes.Red, x_zahyou, y_zahyou + hyousu_tate)
                             G1.DrawString("○", esan_font, Brushes.Red, x_zahyou, y_zahyou + hyousu_tate + hyousu_tate)
                         End If
-                        sss = sss + kaito_fname * 3
+                        sss = sss + group_points * 3
                     End If
 
                     If groupe(jj, 3) >= 10000 Then
@@ -764,14 +764,14 @@ Partial Class Form1
                     Form5.DataGridView2.RowCount = kekka_su
                     For jj = 1 To groupe_count
                         answer = RTrim(LTrim(Str(groupe(jj, 3))))
-                        kaito_fname = groupe(jj, 3)
+                        group_points = groupe(jj, 3)
                         ' For coded groups the grid shows the points from the last three
                         ' digits (20000 and up) or twice the points (10000 range).
-                        If kaito_fname >= 10000 Then
-                            If kaito_fname >= 20000 Then
-                                answer = Str(kaito_fname - 1000 * Int(kaito_fname / 1000))
+                        If group_points >= 10000 Then
+                            If group_points >= 20000 Then
+                                answer = Str(group_points - 1000 * Int(group_points / 1000))
                             Else
-                                answer = RTrim(LTrim(Str(2 * (kaito_fname - 10000))))
+                                answer = RTrim(LTrim(Str(2 * (group_points - 10000))))
                             End If
                         End If
                         bepyo_kaito(jj + 1) = answer
@@ -836,12 +836,12 @@ Partial Class Form1
                     '
                     For j = 1 To groupe_count
                         answer = RTrim(LTrim(Str(groupe(j, 3))))
-                        kaito_fname = groupe(j, 3)
-                        If kaito_fname >= 10000 Then
-                            If kaito_fname >= 20000 Then
-                                answer = kaito_fname - 1000 * Int(kaito_fname / 1000)
+                        group_points = groupe(j, 3)
+                        If group_points >= 10000 Then
+                            If group_points >= 20000 Then
+                                answer = group_points - 1000 * Int(group_points / 1000)
                             Else
-                                answer = RTrim(LTrim(Str(2 * (kaito_fname - 10000))))
+                                answer = RTrim(LTrim(Str(2 * (group_points - 10000))))
                             End If
                         End If
                         bepyo_kaito(j + 1) = answer

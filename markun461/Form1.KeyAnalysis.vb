@@ -793,7 +793,7 @@ load_template:
         Next
     End Function
 
-    Private Function filesize(ByVal filenam As String) As Long
+    Private Function shrink_image(ByVal filenam As String) As Long
         Dim i As Long
         Dim g As System.Drawing.Graphics
         Dim bmpMain As Bitmap

@@ -28,7 +28,7 @@ Partial Friend Class Form1
         Dim sort_num_first(3) As Double
         Dim sort_num_last(3) As Double
         Dim idx1, idx2 As Integer
-        Dim err_log_file, kotae, result_char_num, kotae2, sonota_file, bunseki_csv_file, moji_list, out_dir As String
+        Dim err_log_file, kotae, result_char_num, kotae2, mark_chars, bunseki_csv_file, moji_list, out_dir As String
         Dim seikai_flg As Boolean
         Dim str_angle As Integer
         Dim blue_pen As New Pen(Color.Blue)
@@ -187,7 +187,7 @@ Partial Friend Class Form1
             org_img = Bitmap.FromFile(str_file)
             pctSource.Image = org_img
             index_to_bmp()
-            filesize(str_file)
+            shrink_image(str_file)
             ProgressBar1.Value = 0
             ' flg means bmp already holds a bitmap that must be disposed before it is replaced.
             If flg Then
@@ -308,19 +308,19 @@ Partial Friend Class Form1
                         End If
 
                         '③答のマーク文字
-                        sonota_file = ""
+                        mark_chars = ""
                         If k < (Form5.DataGridView2.ColumnCount - 1) Then
-                            sonota_file = Form5.DataGridView2.Item(k + 1, 0).Value
-                            sonota_file = RTrim(LTrim(sonota_file))
+                            mark_chars = Form5.DataGridView2.Item(k + 1, 0).Value
+                            mark_chars = RTrim(LTrim(mark_chars))
                         End If
                         ' Mark-character lists shorter than 20 are padded with spaces to exactly
                         ' 20. An empty list falls back to the default 30 characters.
-                        If Len(sonota_file) < 20 Then
-                            If Len(sonota_file) = 0 Then
-                                sonota_file = "123456789ABCDEFGHIJKLMNOPQRSTU"
+                        If Len(mark_chars) < 20 Then
+                            If Len(mark_chars) = 0 Then
+                                mark_chars = "123456789ABCDEFGHIJKLMNOPQRSTU"
                             Else
-                                sonota_file = sonota_file + "                   "
-                                sonota_file = sonota_file.Substring(0, 20)
+                                mark_chars = mark_chars + "                   "
+                                mark_chars = mark_chars.Substring(0, 20)
                             End If
 
                         End If
@@ -328,10 +328,10 @@ Partial Friend Class Form1
                         ' contains a "1". Each one is joined with "･".
                         If l > groupe(k, 1) Then
                             If InStr(CStr(ListBox1.Items.Item(l - 1)), "1", CompareMethod.Binary) > 0 Then
-                                result_char_num = result_char_num + "･" + dmcnv(kotae, sonota_file)
+                                result_char_num = result_char_num + "･" + dmcnv(kotae, mark_chars)
                             End If
                         Else
-                            result_char_num = dmcnv(kotae, sonota_file)
+                            result_char_num = dmcnv(kotae, mark_chars)
                         End If
                     Next
 
