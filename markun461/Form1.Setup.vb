@@ -243,7 +243,7 @@ Partial Friend Class Form1
     ''' <summary>
     ''' Returns 1 if the folder exists and 0 if not, rather than a Boolean.
     ''' </summary>
-    Private Function dir_exit_(dir_nam As String) As Integer
+    Private Function dir_exists(dir_nam As String) As Integer
         If Directory.Exists(dir_nam) = True Then
             Return 1
         Else
