@@ -549,8 +549,6 @@ Partial Class Form1
                 hhh = 0
                 group_points = 0
 
-                On Error GoTo EEON
-
                 For jj = 1 To groupe_count
                     ERROOO = 20000 + jj
 

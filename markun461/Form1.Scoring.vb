@@ -460,7 +460,6 @@ Partial Friend Class Form1
             tokuten = 0
             manten = 0
             temp = 0
-            On Error GoTo ERR_
             For k = 1 To groupe_count
                 ver_id = 20000 + k
                 bai = 1
